@@ -210,7 +210,7 @@ saida:
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
         ' Only applies when the first input is an AVI file. The list must hold at least one item
         ' before the item at index 0 is read.
-        If UCase(Right(ListBox1.Items.Item(0), 4)) <> ".AVI" Then Exit Sub
+        If UCase(Microsoft.VisualBasic.Right(ListBox1.Items.Item(0), 4)) <> ".AVI" Then Exit Sub
         Button2.Enabled = Not IsNothing(TreeView1.SelectedNode.Index)
 
     End Sub

@@ -33,7 +33,7 @@ Partial Public Class Form1
     Public tipoUser As Integer
     Public totalStreamsAudio As Integer
     Public computadorFAT As Boolean
-    Dim JobsMPG() As String
+    Dim JobsMPG(1000) As String
     Public AVSCodigo As String
     Private totalFrames As Integer
     Private frameCount As Integer
@@ -93,7 +93,7 @@ Partial Public Class Form1
 
     Private v_corcaixa As String
     Private v_corlegendas As String
-    Private delaysAC3() As String
+    Private delaysAC3(1000) As String
     Public pathMenuCaps, pathMenuMain As String
     Private tipoAudio1 As String
     Private tipoAudio2 As String
@@ -106,8 +106,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Two-dimensional, so ReDim Preserve can only change the size of the last dimension.
     ''' </summary>
-    Private AviFiles(,) As String
-    Private SubFiles() As String
+    Private AviFiles(1000, 3) As String
+    Private SubFiles(1000) As String
     Private VideoFile As String
     Private bitrate As String
     Private maxbitrate As String
@@ -158,7 +158,7 @@ Partial Public Class Form1
     Private resINI As String
     Private AudioCodec As String
     Private otherThanAVI As Boolean
-    Private framesOthers() As String
+    Private framesOthers(1000) As String
     Private badResolution As Boolean
     Private ARWidescreen As Boolean
     Public jobsMenuDefs As jobsMenuStruct

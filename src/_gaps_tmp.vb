@@ -1,0 +1,81 @@
+' TEMPORARY: declarations of gaps still to be written; each is removed as its real code lands.
+Partial Public Class Form1
+    Private Sub ProcessAll()
+    End Sub
+End Class
+
+Partial Public Class Form1
+    Private Function tudoOK() As Boolean
+    End Function
+    Private Function capitulos() As String
+    End Function
+    Private Sub prepareLegendas(ByVal x As Boolean)
+    End Sub
+End Class
+Public Class MovieFrames
+    Inherits Form
+    Public Sub New(ByVal f As Form1, ByVal w As Integer, ByVal h As Integer, ByVal file As String, ByVal lang As String)
+    End Sub
+End Class
+Public Class update
+    Inherits Form
+    Public Sub New(ByVal lang As String)
+    End Sub
+End Class
+Public Class vbYouTube
+    Inherits Form
+End Class
+Public Class DVDRip
+    Inherits Form
+    Public Sub New(ByVal d As Form1.rsDefs, ByVal lang As String)
+    End Sub
+End Class
+
+Partial Public Class Form1
+    Private Function JoinScripts() As String
+    End Function
+    Private Function juntarScripts() As String
+    End Function
+    Private Function JoinBadResVideos(ByVal x As Boolean) As String
+    End Function
+    Private Function JoinBadResAudios(ByVal x As Boolean) As String
+    End Function
+    Private Function JoinBadResFFMPEG(ByVal x As Boolean) As String
+    End Function
+    Private Function getCLSID_1() As String
+    End Function
+    Private Function getCLSID_2() As String
+    End Function
+    Private Sub prepareECL_SP1()
+    End Sub
+    Private Sub prepareECL_SP1_Other()
+    End Sub
+    Private Sub prepareECL_SP1_MKV()
+    End Sub
+    Private Sub prepareECL_SP1_upmix()
+    End Sub
+    Private Sub prepareECL_SP2()
+    End Sub
+    Private Sub prepareECL_SP2_Other()
+    End Sub
+    Private Sub prepareECL_SP2_upmix()
+    End Sub
+    Private Sub Trata_FreeEnc()
+    End Sub
+    Private Sub Trata_HCEnc()
+    End Sub
+End Class
+Namespace My.Resources
+    Friend Module Resources
+        Friend ReadOnly Property FLGPORT As System.Drawing.Bitmap
+            Get
+                Return New System.Drawing.Bitmap(16, 16)
+            End Get
+        End Property
+        Friend ReadOnly Property FLGUK As System.Drawing.Bitmap
+            Get
+                Return New System.Drawing.Bitmap(16, 16)
+            End Get
+        End Property
+    End Module
+End Namespace
