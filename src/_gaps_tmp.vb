@@ -1,10 +1,5 @@
 ' TEMPORARY: declarations of gaps still to be written; each is removed as its real code lands.
 Partial Public Class Form1
-    Private Sub ProcessAll()
-    End Sub
-End Class
-
-Partial Public Class Form1
     Private Function tudoOK() As Boolean
     End Function
     Private Function capitulos() As String

@@ -1,0 +1,335 @@
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+#Region "Conversao"
+
+    ''' <summary>
+    ''' The conversion, run on Thread1 by Button5_Click: the film in the form, or each queued job
+    ''' in turn (CarregarJob), through the steps CalcularTarefas counts; joined jobs end in one DVD.
+    ''' </summary>
+    Private Sub ProcessAll()
+        On Error Resume Next
+        Dim j As Integer
+        errosJOBS = 0
+        DVDPronto = False
+        EnableTimer(True)
+
+        If jobsList.Items.Count = 0 Then
+            CalcularTarefas()
+            converterFilme(-1)
+        Else
+            For j = 0 To jobsList.Items.Count - 1
+                DelegateCarregarJob(j)
+                ' tudoINIOK skips these when jobs are queued.
+                loadCCEVersionECL()
+                If EclCCE.Checked Then prepareEclCCE()
+                If j = 0 Then CalcularTarefas()
+                converterFilme(j)
+                limparMemoriaJobs()
+            Next
+            If JuntarJobs.Checked Then autorJobs()
+        End If
+
+        EnableTimer(False)
+        notificar()
+        If language = "english" Then
+            showPopup("Conversion finished (" & errosJOBS & " errors)", True)
+        Else
+            showPopup("Conversão terminada (" & errosJOBS & " erros)", True)
+        End If
+        Me.Invoke(New MethodInvoker(AddressOf desproteger))
+        limparMemoriaFinal()
+    End Sub
+
+    ''' <summary>
+    ''' One film: working folder, sources, QFactor, join, subtitles, video and audio, multiplex,
+    ''' subtitle stream, DVD, ISO and burn. With joined jobs (jobInx >= 0) it stops after the
+    ''' subtitle stream and leaves the film's MPEG in JobsMPG(jobInx).
+    ''' </summary>
+    Private Sub converterFilme(ByVal jobInx As Integer)
+        On Error Resume Next
+        Dim i As Integer
+        Dim juntar As Boolean = jobInx >= 0 And JuntarJobs.Checked
+        Dim mpeg As String
+
+        criticalError = False
+        erroLegendas = False
+        Multiplex = fazerMultiplex.Checked
+        pastaDVD = DVDAuthoring.Checked
+        ImagemISO = fazerISO.Checked And fazerISO.Enabled
+
+        CreateFolder(WorkingPath)
+        If tipoUser <> 2 Then actualizarProgresso()
+        ' The steps below replace the files of the list; UserBox keeps the user's own.
+        UserBox.Items.Clear()
+        For i = 0 To ListBox1.Items.Count - 1
+            UserBox.Items.Add(ListBox1.Items(i))
+        Next
+        UserBox.Visible = True
+        ListBox1.Visible = False
+
+        If otherThanAVI And VideoGen.tipo = "MPEG2" Then
+            ' Already MPEG-2: ffmpeg keeps the picture, the audio is demuxed beside it.
+            Thread2 = New Threading.Thread(AddressOf threadFFMPEG)
+            Thread2.Start()
+            threadAudio()
+            Thread2.Join()
+            actualizarProgresso()
+        Else
+            If otherThanAVI Then
+                Select Case VideoGen.tipo
+                    Case "WMV" : convertWMV()
+                    Case "FLV" : convertFLV()
+                    Case "RMVB" : convertRealMedia()
+                    Case "MPEG1" : convertMPEG()
+                End Select
+            ElseIf badResolution Then
+                converterResolucoes()
+            End If
+            If usarVDUB.Checked And Not otherThanAVI Then tratarVBR()
+            getAviInfo()
+
+            If pass1.Checked And Encoder.SelectedIndex < 2 And roba.Checked Then
+                simulacao()
+                actualizarProgresso()
+                If otherThanAVI Then actualizarProgresso()
+            End If
+
+            If ListBox1.Items.Count > 1 And Not otherThanAVI And Not badResolution Then
+                AVISpeedJoin()
+                If Not IO.File.Exists(WorkingPath & "avi_muxed.avi") Then SlowJoin()
+                getAviInfo()
+                actualizarProgresso()
+            End If
+
+            If ListBox2.Items.Count > 0 Then
+                loadLegendas()
+                prepareLegendas(colarLegendas)
+                If colarLegendas Then escreverEstilo()
+                actualizarProgresso()
+            End If
+
+            If dualcore.Checked And Encoder.SelectedIndex < 5 Then
+                Thread2 = New Threading.Thread(AddressOf threadVideo)
+                Thread3 = New Threading.Thread(AddressOf threadAudio)
+                Thread2.Start()
+                Thread3.Start()
+                Thread2.Join()
+                Thread3.Join()
+                actualizarProgresso()
+            Else
+                threadVideo()
+                actualizarProgresso()
+                ' ConvertXtoDVD and FFMPEG take the audio from the script themselves.
+                If Encoder.SelectedIndex < 5 Then threadAudio()
+                actualizarProgresso()
+            End If
+            If (regiaoOutput.SelectedIndex = 1 Or (InStr(AviInfo.frameRate.ToString, "25") = 0 And sourceDTS)) And Not otherThanAVI Then actualizarProgresso()
+
+            ' ConvertXtoDVD writes its own DVD folder.
+            If Encoder.SelectedIndex = 5 Then
+                makeVSOISO()
+                Exit Sub
+            End If
+        End If
+
+        If Multiplex And Encoder.SelectedIndex <> 6 Then
+            fazerMultiplexagem()
+            actualizarProgresso()
+        End If
+
+        mpeg = WorkingPath & "multiplex.mpg"
+        If ListBox2.Items.Count > 0 And Not criticalError And Not colarLegendas Then
+            mpeg = muxLegendas(IIf(juntar, "Muxed_File_subbed_" & jobInx & ".mpg", "Muxed_File_subbed.mpg"))
+            actualizarProgresso()
+        End If
+
+        If juntar Then
+            JobsMPG(jobInx) = mpeg
+            Exit Sub
+        End If
+
+        If pastaDVD And Multiplex Then
+            If RadioButton4.Checked Then
+                autorDVD(Replace(Replace(DVDFullMenus.Text, "#MENU_MAIN#", pathMenuMain), "#MENU_CAPS#", pathMenuCaps), mpeg)
+            Else
+                autorDVD(DVDChapters.Text, mpeg)
+            End If
+            actualizarProgresso()
+            If erroDVD Then
+                DVDMuxman(VideoFile, Replace(AudioFile, """", ""))
+                Exit Sub
+            End If
+            makeVSOISO()
+            If ImagemISO Then actualizarProgresso()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The joined jobs on one DVD: one title per job (DVDMultiJobs), or with the titles menu that
+    ''' gerarJobsMenu builds (DVDJobsMenu).
+    ''' </summary>
+    Private Sub autorJobs()
+        On Error Resume Next
+        Dim j As Integer
+        Dim titulos As String = ""
+        Dim botoes As String = ""
+        Dim xml As String
+        For j = 0 To jobsList.Items.Count - 1
+            titulos &= "<pgc><vob file=""" & JobsMPG(j) & """ /></pgc>" & vbCrLf
+            botoes &= "<button>jump title " & (j + 1) & ";</button>" & vbCrLf
+        Next
+        xml = DVDMultiJobs.Text
+        If jobsMenu.Checked Then
+            gerarJobsMenu()
+            If Not jobsMenuDefs.erro Then xml = Replace(Replace(DVDJobsMenu.Text, "#MENU#", jobsMenuDefs.titlesMenu), "#BUTTONS#", botoes)
+        End If
+        autorDVD(Replace(xml, "#TITLES#", titulos), "")
+        If Not erroDVD Then makeVSOISO()
+    End Sub
+
+    ''' <summary>
+    ''' Writes the authoring XML (#DESTINO# #REGIAO# #MPEG# #CAPS#) and runs dvdauthor into
+    ''' WorkingPath\dvd, the folder makeVSOISO makes the image of. Sets erroDVD.
+    ''' </summary>
+    Private Sub autorDVD(ByVal xml As String, ByVal mpeg As String)
+        On Error Resume Next
+        If language = "english" Then
+            DelegateRelatorio("Starting DVD authoring, wait...", True)
+        Else
+            DelegateRelatorio("A construir o DVD, aguarde...", True)
+        End If
+        EraseDirectory(WorkingPath & "dvd")
+        xml = Replace(xml, "#DESTINO#", WorkingPath & "dvd")
+        xml = Replace(xml, "#REGIAO#", IIf(regiaoOutput.SelectedIndex = 0, "pal", "ntsc"))
+        xml = Replace(xml, "#MPEG#", mpeg)
+        xml = Replace(xml, "#CAPS#", DVDCaps)
+        escreveBAT(xml, WorkingPath & "DVDAuthor.xml")
+
+        processo.programa = """" & startupfolder & "dvdauthor\dvdauthor"""
+        processo.args = "-x """ & WorkingPath & "DVDAuthor.xml"""
+        processo.hide = True
+        Call startProcess(processo, False)
+
+        erroDVD = pExitCode <> 0 Or Not IO.File.Exists(WorkingPath & "dvd\VIDEO_TS\VIDEO_TS.IFO")
+        If erroDVD Then
+            If language = "english" Then
+                DelegateRelatorio("(ERROR) DVD authoring failure", False)
+            Else
+                DelegateRelatorio("(ERRO) Falhou a construção do DVD", False)
+            End If
+        Else
+            If language = "english" Then
+                DelegateRelatorio("(OK) DVD ready", False)
+            Else
+                DelegateRelatorio("(OK) Finalizou a construção do DVD", False)
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Multiplexes the encoded video with the audio into WorkingPath\multiplex.mpg (mplex).
+    ''' </summary>
+    Private Sub fazerMultiplexagem()
+        On Error Resume Next
+        If language = "english" Then
+            DelegateRelatorio("Multiplexing video and audio, wait...", True)
+        Else
+            DelegateRelatorio("A multiplexar vídeo e audio, aguarde...", True)
+        End If
+        processo.programa = """" & startupfolder & "dvdauthor\mplex"""
+        processo.args = "-f 8 -o """ & WorkingPath & "multiplex.mpg"" """ & VideoFile & """ """ & Replace(AudioFile, """", "") & """"
+        processo.hide = True
+        Call startProcess(processo, False)
+
+        criticalError = GetSize(WorkingPath & "multiplex.mpg") <= 0
+        If criticalError Then
+            If language = "english" Then
+                DelegateRelatorio("(ERROR) Multiplex failure", False)
+            Else
+                DelegateRelatorio("(ERRO) Falhou a multiplexagem", False)
+            End If
+        Else
+            If language = "english" Then
+                DelegateRelatorio("(OK) Video and audio multiplexed", False)
+            Else
+                DelegateRelatorio("(OK) Vídeo e audio multiplexados", False)
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Adds legendas.srt to multiplex.mpg as a subpicture stream (spumux with SubXML, or
+    ''' SubXML_Other for the other sources). Returns the MPEG to author: the subtitled one, or
+    ''' multiplex.mpg when spumux failed (erroLegendas).
+    ''' </summary>
+    Private Function muxLegendas(ByVal saida As String) As String
+        On Error Resume Next
+        Dim xml As String
+        Dim charset As String = "ISO-8859-1"
+        Dim lingua As String = srtCharset.Text
+
+        If language = "english" Then
+            DelegateRelatorio("Adding subtitles to the DVD stream, wait...", True)
+        Else
+            DelegateRelatorio("A juntar as legendas ao vídeo, aguarde...", True)
+        End If
+        ' The language's own code page, e.g. "Czech (cs)" gives CP1250.
+        If InStr(lingua, "(") > 0 Then charset = "CP" & New Globalization.CultureInfo(Split(Split(lingua, "(")(1), ")")(0)).TextInfo.ANSICodePage
+
+        If otherThanAVI Then xml = SubXML_Other.Text Else xml = SubXML.Text
+        xml = Replace(xml, "#LEGENDA#", WorkingPath & "legendas.srt")
+        xml = Replace(xml, "#FONTE#", fontFile())
+        xml = Replace(xml, "#TAMANHO#", subsize.Text)
+        xml = Replace(xml, "#MARGEM#", margem.Text)
+        xml = Replace(xml, "#HORIZONTAL#", alinhamentoHorizontal.Text)
+        xml = Replace(xml, "#VERTICAL#", alinhamentoVertical.Text)
+        xml = Replace(xml, "#CHARSET#", charset)
+        xml = Replace(xml, "#FPS#", Replace(AviInfo.frameRate.ToString, ",", "."))
+        xml = Replace(xml, "#LARGURA#", "720")
+        xml = Replace(xml, "#ALTURA#", IIf(regiaoOutput.SelectedIndex = 0, "576", "480"))
+        escreveBAT(xml, WorkingPath & "legendas.xml")
+        escreveBAT("""" & startupfolder & "dvdauthor\spumux"" """ & WorkingPath & "legendas.xml"" < """ & WorkingPath & "multiplex.mpg"" > """ & WorkingPath & saida & """", WorkingPath & "spumux.bat")
+
+        processo.programa = WorkingPath & "spumux.bat"
+        processo.args = ""
+        processo.hide = True
+        Call startProcess(processo, False)
+
+        erroLegendas = GetSize(WorkingPath & saida) <= 0
+        If erroLegendas Then
+            If language = "english" Then
+                DelegateRelatorio("(ERROR) Subtitles failure", False)
+            Else
+                DelegateRelatorio("(ERRO) Falhou a junção das legendas", False)
+            End If
+            Return WorkingPath & "multiplex.mpg"
+        End If
+        If language = "english" Then
+            DelegateRelatorio("(OK) Subtitles added", False)
+        Else
+            DelegateRelatorio("(OK) Legendas adicionadas", False)
+        End If
+        Return WorkingPath & saida
+    End Function
+
+    ''' <summary>
+    ''' The style TextSub reads beside legendas.srt when the subtitles are burned into the picture.
+    ''' </summary>
+    Private Sub escreverEstilo()
+        On Error Resume Next
+        Dim estilo As String = subStyle.Text
+        estilo = Replace(estilo, "#FONTE#", fonteLegendas.Text)
+        estilo = Replace(estilo, "#TAMANHO#", subsize.Text)
+        estilo = Replace(estilo, "#COR1#", v_corlegendas)
+        estilo = Replace(estilo, "#COR2#", v_corcaixa)
+        estilo = Replace(estilo, "#MARGEM#", margem.Text)
+        ' right, left, center are the SSA alignments 3, 1, 2.
+        estilo = Replace(estilo, "#ALINHAMENTO#", Choose(alinhamentoHorizontal.SelectedIndex + 1, "3", "1", "2"))
+        estilo = Replace(estilo, "#CAIXA#", tamanhoCaixa.Text)
+        escreveBAT(estilo, WorkingPath & "legendas.srt.style")
+    End Sub
+
+#End Region
+
+End Class
