@@ -65,17 +65,3 @@ Partial Public Class Form1
     Private Sub Trata_HCEnc()
     End Sub
 End Class
-Namespace My.Resources
-    Friend Module Resources
-        Friend ReadOnly Property FLGPORT As System.Drawing.Bitmap
-            Get
-                Return New System.Drawing.Bitmap(16, 16)
-            End Get
-        End Property
-        Friend ReadOnly Property FLGUK As System.Drawing.Bitmap
-            Get
-                Return New System.Drawing.Bitmap(16, 16)
-            End Get
-        End Property
-    End Module
-End Namespace
