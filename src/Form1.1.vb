@@ -288,6 +288,7 @@ Partial Public Class Form1
         xml = Replace(xml, "#FPS#", Replace(AviInfo.frameRate.ToString, ",", "."))
         xml = Replace(xml, "#LARGURA#", "720")
         xml = Replace(xml, "#ALTURA#", IIf(regiaoOutput.SelectedIndex = 0, "576", "480"))
+        xml = Replace(xml, "#REGIAO#", IIf(regiaoOutput.SelectedIndex = 0, "PAL", "NTSC"))
         escreveBAT(xml, WorkingPath & "legendas.xml")
         escreveBAT("""" & startupfolder & "dvdauthor\spumux"" """ & WorkingPath & "legendas.xml"" < """ & WorkingPath & "multiplex.mpg"" > """ & WorkingPath & saida & """", WorkingPath & "spumux.bat")
 
