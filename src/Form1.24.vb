@@ -12,7 +12,7 @@ Imports Microsoft.Win32
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Function tudoINIOK() As Boolean
+    Private Function tudoINIOK(Optional ByVal novoJob As Boolean = False) As Boolean
 
         ' Any runtime error jumps to the label at the end, which has no Return, so the function
         ' then returns False and the job does not start, with no message.
@@ -32,10 +32,13 @@ Partial Public Class Form1
         Else
             liv0 = contador8_1
         End If
+        ' A job being queued (novoJob, from tudoOK) has only the space the queued jobs leave.
+        If novoJob Then liv0 = liv0 - jobsSpace
 
-        ' When the jobs list already holds items, every check below is skipped. The free-space
-        ' readings above are still taken.
-        If jobsList.Items.Count > 0 Then Return True
+        ' When the jobs list already holds items, every check below is skipped, except for a job
+        ' being queued, which is checked like the first. The free-space readings above are still
+        ' taken.
+        If jobsList.Items.Count > 0 And Not novoJob Then Return True
 
         ' This notice appears before the VSO executable check, so it can show even when that check
         ' then stops the job.
@@ -207,6 +210,34 @@ Partial Public Class Form1
 
         If EclCCE.Checked = True Then
             prepareEclCCE()
+        End If
+
+        Return True
+
+er:
+
+    End Function
+
+    ''' <summary>
+    ''' Checks the form before addJob queues it: every check of tudoINIOK (which also sets
+    ''' WorkingPath), then that no queued job converts in the same working folder already.
+    ''' </summary>
+    Private Function tudoOK() As Boolean
+        ' As in tudoINIOK, an error gives False, so addJob queues nothing.
+        On Error GoTo er
+        Dim jobDuplicado As Integer
+
+        If Not tudoINIOK(True) Then Return False
+
+        ' PastaTrabalhoDuplicada gives the 1-based job number, or -1 when the folder is free.
+        jobDuplicado = PastaTrabalhoDuplicada(WorkingPath)
+        If jobDuplicado <> -1 Then
+            If language = "english" Then
+                MessageBox.Show("Working folder already used by job " & jobDuplicado & " :" + vbCrLf + vbCrLf + Path.GetFullPath(WorkingPath), "Warning", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
+            Else
+                MessageBox.Show("A pasta de trabalho já é usada pelo job " & jobDuplicado & " :" + vbCrLf + vbCrLf + Path.GetFullPath(WorkingPath), "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
+            End If
+            Return False
         End If
 
         Return True

@@ -5,8 +5,6 @@ Partial Public Class Form1
 End Class
 
 Partial Public Class Form1
-    Private Function tudoOK() As Boolean
-    End Function
     Private Function capitulos() As String
     End Function
     Private Sub prepareLegendas(ByVal x As Boolean)
