@@ -374,6 +374,27 @@ Err_Handler:
     End Function
 
 
+    ''' <summary>
+    ''' Chapter starts for the DVD chapters menu (RadioButton4), whose nine chapter buttons need
+    ''' nine entries: the total length split evenly, the first at 00:00:00. For example, 5400 s
+    ''' gives 00:00:00,00:10:00,00:20:00 up to 01:20:00.
+    ''' </summary>
+    Private Function capitulos() As String
+        On Error GoTo Err_Handler
+        Dim duraTotal As Double = tempoCapitulos()
+        Dim inicio As TimeSpan
+        Dim temp As String = ""
+        For i As Integer = 0 To 8
+            ' Whole seconds, rounded down, so no start lies past the end.
+            inicio = New TimeSpan(0, 0, CInt(Int(duraTotal * i / 9)))
+            temp = temp & formataTempo(inicio.Hours.ToString) & ":" & formataTempo(inicio.Minutes.ToString) & ":" & formataTempo(inicio.Seconds.ToString)
+            If i <> 8 Then temp = temp & ","
+        Next
+        Return temp
+Err_Handler:
+        Return "00:00:00"
+    End Function
+
     Private Function capsMenuSeries() As String
         On Error GoTo Err_Handler
         Dim duracao() As TimeSpan

@@ -5,8 +5,6 @@ Partial Public Class Form1
 End Class
 
 Partial Public Class Form1
-    Private Function capitulos() As String
-    End Function
     Private Sub prepareLegendas(ByVal x As Boolean)
     End Sub
 End Class
