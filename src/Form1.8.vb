@@ -171,6 +171,28 @@ Err_Handler:
         Next
     End Sub
 
+    ''' <summary>
+    ''' Writes WorkingPath & "legendas.srt" from the subtitle files loadLegendas put in SubFiles,
+    ''' through SubsClass, which also applies the custom dictionary when useDic is checked. One
+    ''' file is copied. With two, for the two parts of a film, the second follows the first with
+    ''' its times moved on by the length of the first video; SubsClass joins two, so a third file
+    ''' is left out. fixas: the subtitles are burned into the picture (legendasColadas), and
+    ''' SubsClass then writes the file as UTF-8.
+    ''' </summary>
+    Private Sub prepareLegendas(ByVal fixas As Boolean)
+        On Error Resume Next
+        Dim legendas As SubsClass
+        If ListBox2.Items.Count > 1 Then
+            legendas = New SubsClass(Me, New String() {SubFiles(0), SubFiles(1)}, WorkingPath, fixas, getDuracao(0))
+            legendas.loadLegendas()
+            legendas.Join()
+        Else
+            legendas = New SubsClass(Me, New String() {SubFiles(0)}, WorkingPath, fixas, 0)
+            legendas.loadLegendas()
+            legendas.Copiar()
+        End If
+    End Sub
+
     Private Sub deleteTmp(ByVal f As String)
         On Error Resume Next
         ' Without a working folder, Kill would act on the current directory.

@@ -16,6 +16,29 @@ Public Class SubsClass
     Private language As String
     Private legendasFixas As Boolean
 
+    ''' <summary>
+    ''' ficheiros: the subtitle files in the order of their videos; pasta: the working folder,
+    ''' ending in "\"; fixas: burned-in subtitles; tempo: the seconds by which Join moves the
+    ''' second file's times on (the length of the first video).
+    ''' </summary>
+    Sub New(ByVal form As Form1, ByVal ficheiros() As String, ByVal pasta As String, ByVal fixas As Boolean, ByVal tempo As Double)
+        formObj = form
+        Files = ficheiros
+        WorkingPath = pasta
+        legendasFixas = fixas
+        ultimoTempo = TimeSpan.FromSeconds(tempo)
+        ' The encoding that the files and custom.dic are read in, as Form1 and frmDicionario do.
+        language = "iso-8859-1"
+        ReDim SubFiles(UBound(Files))
+    End Sub
+
+    ''' <summary>
+    ''' One subtitle file: legendas.srt is that file as read, written as Join writes.
+    ''' </summary>
+    Sub Copiar()
+        Gravar(String.Join(vbNewLine, SubFiles(0).old_text) & vbNewLine, "")
+    End Sub
+
     Sub Join()
         Dim tempoini(3) As Integer
         Dim tempofim(3) As Integer
@@ -136,6 +159,14 @@ Public Class SubsClass
             texto2 = texto2 & SubFiles(1).new_text(linhas) & vbNewLine
         Next
 
+        Gravar(texto1, texto2)
+    End Sub
+
+    ''' <summary>
+    ''' Applies the custom dictionary when useDic is checked, then writes texto1 and texto2 to
+    ''' legendas.srt.
+    ''' </summary>
+    Private Sub Gravar(ByVal texto1 As String, ByVal texto2 As String)
         If formObj.useDic.Checked = True Then
             loadDic()
             texto1 = dicionario(texto1)

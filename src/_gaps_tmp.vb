@@ -4,10 +4,6 @@ Partial Public Class Form1
     End Sub
 End Class
 
-Partial Public Class Form1
-    Private Sub prepareLegendas(ByVal x As Boolean)
-    End Sub
-End Class
 Public Class MovieFrames
     Inherits Form
     Public Sub New(ByVal f As Form1, ByVal w As Integer, ByVal h As Integer, ByVal file As String, ByVal lang As String)
