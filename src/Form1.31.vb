@@ -718,7 +718,8 @@ L0:
         Return msDelay.ToString()
     End Function
 
-    Private Function getVideoID(ByVal nome As String) As String
+    ' Shared, so that vbYouTube, which is given no Form1, takes the id the same way.
+    Friend Shared Function getVideoID(ByVal nome As String) As String
 
         On Error GoTo L0
 

@@ -4,25 +4,6 @@ Partial Public Class Form1
     End Sub
 End Class
 
-Public Class MovieFrames
-    Inherits Form
-    Public Sub New(ByVal f As Form1, ByVal w As Integer, ByVal h As Integer, ByVal file As String, ByVal lang As String)
-    End Sub
-End Class
-Public Class update
-    Inherits Form
-    Public Sub New(ByVal lang As String)
-    End Sub
-End Class
-Public Class vbYouTube
-    Inherits Form
-End Class
-Public Class DVDRip
-    Inherits Form
-    Public Sub New(ByVal d As Form1.rsDefs, ByVal lang As String)
-    End Sub
-End Class
-
 Partial Public Class Form1
     Private Function JoinScripts() As String
     End Function
