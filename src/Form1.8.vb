@@ -171,6 +171,28 @@ Err_Handler:
         Next
     End Sub
 
+    ''' <summary>
+    ''' Writes WorkingPath & "legendas.srt" from the subtitle files loadLegendas put in SubFiles,
+    ''' through SubsClass, which also applies the custom dictionary when useDic is checked. One
+    ''' file is copied. With two, for the two parts of a film, the second follows the first with
+    ''' its times moved on by the length of the first video; SubsClass joins two, so a third file
+    ''' is left out. fixas: the subtitles are burned into the picture (legendasColadas), and
+    ''' SubsClass then writes the file as UTF-8.
+    ''' </summary>
+    Private Sub prepareLegendas(ByVal fixas As Boolean)
+        On Error Resume Next
+        Dim legendas As SubsClass
+        If ListBox2.Items.Count > 1 Then
+            legendas = New SubsClass(Me, New String() {SubFiles(0), SubFiles(1)}, WorkingPath, fixas, getDuracao(0))
+            legendas.loadLegendas()
+            legendas.Join()
+        Else
+            legendas = New SubsClass(Me, New String() {SubFiles(0)}, WorkingPath, fixas, 0)
+            legendas.loadLegendas()
+            legendas.Copiar()
+        End If
+    End Sub
+
     Private Sub deleteTmp(ByVal f As String)
         On Error Resume Next
         ' Without a working folder, Kill would act on the current directory.
@@ -373,6 +395,27 @@ Err_Handler:
         Return CStr(audioSize)
     End Function
 
+
+    ''' <summary>
+    ''' Chapter starts for the DVD chapters menu (RadioButton4), whose nine chapter buttons need
+    ''' nine entries: the total length split evenly, the first at 00:00:00. For example, 5400 s
+    ''' gives 00:00:00,00:10:00,00:20:00 up to 01:20:00.
+    ''' </summary>
+    Private Function capitulos() As String
+        On Error GoTo Err_Handler
+        Dim duraTotal As Double = tempoCapitulos()
+        Dim inicio As TimeSpan
+        Dim temp As String = ""
+        For i As Integer = 0 To 8
+            ' Whole seconds, rounded down, so no start lies past the end.
+            inicio = New TimeSpan(0, 0, CInt(Int(duraTotal * i / 9)))
+            temp = temp & formataTempo(inicio.Hours.ToString) & ":" & formataTempo(inicio.Minutes.ToString) & ":" & formataTempo(inicio.Seconds.ToString)
+            If i <> 8 Then temp = temp & ","
+        Next
+        Return temp
+Err_Handler:
+        Return "00:00:00"
+    End Function
 
     Private Function capsMenuSeries() As String
         On Error GoTo Err_Handler
