@@ -263,7 +263,7 @@ er:
     End Function
 
 
-    Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button5.Click
         ' Every error in this handler is skipped silently, including a failure to build or start
         ' the worker thread.
         On Error Resume Next

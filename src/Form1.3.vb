@@ -390,7 +390,7 @@ failure:
     ''' On close, settings are saved first, before background work is stopped, so that a failure
     ''' while stopping cannot lose them.
     ''' </summary>
-    Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
 
         Try

@@ -453,7 +453,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
         ' Every failure below, such as killing a process that has already exited, is skipped and
         ' the next step still runs.
@@ -520,7 +520,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim credits As New frmCreditos(language)
         credits.Show()
     End Sub

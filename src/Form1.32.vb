@@ -143,11 +143,11 @@ Partial Public Class Form1
     End Sub
 #End Region
 
-    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         MsgBox(jobsMenuDefs.pathImagem)
     End Sub
 
-    Private Sub TextBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Click
         ' Clicks are ignored while Button5 is disabled.
         If Button5.Enabled = False Then Exit Sub
 

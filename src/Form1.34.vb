@@ -359,7 +359,7 @@ Partial Public Class Form1
         If Me.Encoder.SelectedIndex <= 4 Then LegendasPrefs()
     End Sub
 
-    Private Sub Encoder_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Encoder_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Encoder.SelectedIndexChanged
         protegerEncoder()
     End Sub
 
@@ -368,7 +368,7 @@ Partial Public Class Form1
     ''' either handler runs. DVDDrives belongs to Nero and DVDRW to ImgBurn, so only the active
     ''' program's drive list is enabled.
     ''' </summary>
-    Private Sub useImgBurn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub useImgBurn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles useImgBurn.Click
         If Me.useImgBurn.Checked = True Then
             Me.DVDDrives.Enabled = False
             Me.DVDRW.Enabled = True
@@ -382,18 +382,18 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub DVDDrives_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DVDDrives_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DVDDrives.SelectedIndexChanged
         ' While erroNero is set, changing the selection is not passed to DVDBurn.
         If Not erroNero Then Call DVDBurn.changeDrive(DVDDrives.SelectedIndex)
     End Sub
 
-    Private Sub DVDRW_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DVDRW_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DVDRW.SelectedIndexChanged
         ' Keeps only the first two characters of the chosen item, for example "E: DVD-RW" gives
         ' "E:".
         Me.DVDRW.SelectedText = Strings.Left(CStr(Me.DVDRW.Items.Item(Me.DVDRW.SelectedIndex)), 2)
     End Sub
 
-    Private Sub TextBox2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Click
         On Error Resume Next
         Dim dosPath As String = ""
         Dim openFileDialog1 As New OpenFileDialog
@@ -430,7 +430,7 @@ Partial Public Class Form1
         Me.gravacao.Enabled = Me.burn.Checked And Me.burn.Enabled
     End Sub
 
-    Private Sub UseNero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UseNero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseNero.Click
         If Me.UseNero.Checked = True Then
             Me.DVDDrives.Enabled = True
             Me.DVDRW.Enabled = False
@@ -444,7 +444,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         On Error Resume Next
         Dim openFileDialog1 As New OpenFileDialog
         Dim msg6 As String = ""
@@ -483,7 +483,7 @@ Partial Public Class Form1
         MessageBox.Show(msg1, msg2, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
     End Sub
 
-    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles jobsPanel.Click
         ' expand records whether the jobs panel is shown. Widening the form by 165 pixels (692 to
         ' 857) reveals it, and the button text points the way it will move next.
         expand = Not (expand)

@@ -347,7 +347,7 @@ Partial Public Class Form1
         If manual = True Then statusLista.Items.Clear()
     End Sub
 
-    Private Sub addJob_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub addJob_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addJob.Click
         ' Any failing step is skipped and the job is still queued, with that field left at its
         ' default.
         On Error Resume Next
@@ -556,7 +556,7 @@ error_handler:
         Err.Raise(Err.Number, , "You must pass a resizable array to this function")
     End Sub
 
-    Private Sub delJob_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub delJob_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles delJob.Click
         ' The handler label sits at the end of the sub. Any failure skips the remaining steps,
         ' including limparForm, without reporting an error.
         On Error GoTo error_handler

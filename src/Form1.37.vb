@@ -198,7 +198,7 @@ saida:
 
     End Sub
 
-    Private Sub regiaoOutput_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub regiaoOutput_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles regiaoOutput.SelectedIndexChanged
         ' Bitrate is recalculated only when there are input files to base it on.
         If ListBox1.Items.Count = 0 Then
             Exit Sub
@@ -300,7 +300,7 @@ saida:
 
     End Sub
 
-    Private Sub temporarios_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub temporarios_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles temporarios.CheckedChanged
         On Error Resume Next
         ' manterTemporarios mirrors the checkbox; nothing else is changed here.
         If temporarios.Checked Then
@@ -338,11 +338,11 @@ saida:
         Return "&H00" & Blue & Green & Red
     End Function
 
-    Private Sub Mkc_ColorCombobox1_SelectedColorChanged(ByVal SelectedColor As System.Drawing.Color)
+    Private Sub Mkc_ColorCombobox1_SelectedColorChanged(ByVal SelectedColor As System.Drawing.Color) Handles Mkc_ColorCombobox1.SelectedColorChanged
         v_corlegendas = ColorHex(SelectedColor)
     End Sub
 
-    Private Sub Mkc_ColorCombobox2_SelectedColorChanged(ByVal SelectedColor As System.Drawing.Color)
+    Private Sub Mkc_ColorCombobox2_SelectedColorChanged(ByVal SelectedColor As System.Drawing.Color) Handles Mkc_ColorCombobox2.SelectedColorChanged
         v_corcaixa = ColorHex(SelectedColor)
     End Sub
 
@@ -391,13 +391,13 @@ saida:
         Exit Sub
     End Sub
 
-    Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click
         Dim frmChapters1 As New frmChapters(Me, DVDCaps, language)
         frmChapters1.Show()
 
     End Sub
 
-    Private Sub incluirUserCaps_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub incluirUserCaps_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles incluirUserCaps.CheckedChanged
         On Error Resume Next
         If incluirUserCaps.Checked Then
             userTempo.Enabled = True
@@ -413,12 +413,12 @@ saida:
 
     End Sub
 
-    Private Sub series_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub series_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles series.CheckedChanged
         ' Recalculates whether the box was checked or unchecked.
         DVDCaps = capsSeries()
     End Sub
 
-    Private Sub userTempo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub userTempo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles userTempo.SelectedIndexChanged
         DVDCaps = UserCaps()
 
     End Sub
@@ -712,7 +712,7 @@ saida:
 
     End Sub
 
-    Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
         ' The language is stored first, then the whole application restarts instead of relabelling
         ' the open form.
         language = "english"
@@ -720,13 +720,13 @@ saida:
 
     End Sub
 
-    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
         language = "portuguese"
         Application.Restart()
 
     End Sub
 
-    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
 
         On Error Resume Next
 
@@ -755,7 +755,7 @@ saida:
 
     End Sub
 
-    Private Sub dualcore_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dualcore_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dualcore.CheckedChanged
         On Error Resume Next
         ' The three thread-count selectors and their labels are usable only on a multi-core setup.
         If dualcore.Checked = True Then
@@ -777,7 +777,7 @@ saida:
 
     End Sub
 
-    Private Sub boostStereo_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub boostStereo_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles boostStereo.CheckedChanged
         On Error Resume Next
         volumeStereo.Enabled = boostStereo.Checked
 
@@ -811,7 +811,7 @@ saida:
 
     End Sub
 
-    Private Sub boostAC3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub boostAC3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles boostAC3.CheckedChanged
         On Error Resume Next
 
         volumeAC3.Enabled = boostAC3.Checked
@@ -834,7 +834,7 @@ saida:
 
     End Sub
 
-    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton4.Click
         On Error Resume Next
         Dim frmSettings As New Config(language)
         frmSettings.Show()
@@ -847,7 +847,7 @@ saida:
         frmRip1.Show()
     End Sub
 
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
 
         ' The working folder must exist before the options form gets it and the subtitle preview
         ' files.
@@ -871,7 +871,7 @@ saida:
 
     End Sub
 
-    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         On Error Resume Next
         Dim archivo As String = ""
 
@@ -907,7 +907,7 @@ saida:
         Update()
     End Sub
 
-    Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
         GroupBox17.Enabled = RadioButton4.Checked
         ' Choosing the chapter menu disables the user interval controls. Unchecking leaves DVDCaps
         ' as it was.
@@ -925,7 +925,7 @@ saida:
     End Sub
 
 
-    Private Sub construirMenus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub construirMenus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles construirMenus.Click
         On Error GoTo saida
         Dim x As Integer
 

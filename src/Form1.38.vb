@@ -34,11 +34,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub dropBitrate_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dropBitrate_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dropBitrate.SelectedIndexChanged
         calcBitrate()
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pass1.CheckedChanged
         On Error Resume Next
         If Encoder.SelectedIndex = 0 Or Encoder.SelectedIndex = 1 Then
             If pass1.Checked Then
@@ -78,7 +78,7 @@ Partial Public Class Form1
         calcBitrate()
     End Sub
 
-    Private Sub txtBitrate_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtBitrate_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBitrate.Leave
         On Error GoTo errHandler
         If Not IsNumeric(txtBitrate.Text) Then txtBitrate.Text = bitrate
         ' A value equal to maxbitrate is rejected as well. A value too large for CInt raises an
@@ -90,7 +90,7 @@ errHandler:
         txtBitrate.Text = bitrate
     End Sub
 
-    Private Sub qfactor_recomendado_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub qfactor_recomendado_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles qfactor_recomendado.Leave
         On Error GoTo errH
         If Not IsNumeric(qfactor_recomendado.Text) Then GoTo errH
         ' Non-numeric values, values below 1, and values too large for CInt all fall through to
@@ -101,7 +101,7 @@ errH:
         calcQfact()
     End Sub
 
-    Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button21.Click
         On Error Resume Next
         Dim index As Integer
         ' TreeView1 and ListBox1 are removed at the same index, so both lists must always hold the
@@ -146,7 +146,7 @@ errH:
 
     End Sub
 
-    Private Sub mnuCaps_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuCaps_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCaps.CheckedChanged
         On Error Resume Next
         ' The chapter list is rebuilt from capsMenuSeries or from capitulos each time the option
         ' changes.
@@ -175,21 +175,21 @@ errH:
         End Try
     End Sub
 
-    Private Sub btnDic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDic.Click
         ' This local name hides the form's dic field; opening the editor does not reload it.
         Dim dic As New frmDicionario(startupfolder, language)
         dic.Show()
     End Sub
 
-    Private Sub DVD5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DVD5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DVD5.SelectedIndexChanged
         calcBitrate()
     End Sub
 
-    Private Sub dropABit_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dropABit_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dropABit.SelectedIndexChanged
         calcBitrate()
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
 
             Dim preview As String
@@ -207,21 +207,21 @@ errH:
 
     End Sub
 
-    Private Sub EclCCE_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EclCCE_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EclCCE.CheckedChanged
         On Error Resume Next
         ' While EclCCE is checked, the matrix choice is locked.
         Label23.Enabled = Not EclCCE.Checked
         matrix.Enabled = Not EclCCE.Checked
     End Sub
 
-    Private Sub matrix_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub matrix_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles matrix.SelectedIndexChanged
         ' A matrix change affects both the bitrate and the QFactor, so both are recalculated.
         calcBitrate()
         calcQfact()
     End Sub
 
 
-    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
         'limpar form
         desproteger()
         If jobsList.Items.Count > 0 Then
@@ -237,11 +237,11 @@ errH:
         limparForm(True)
     End Sub
 
-    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         VDubWarnings()
     End Sub
 
-    Private Sub keepMatroska_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub keepMatroska_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles keepMatroska.CheckedChanged
         On Error Resume Next
         ' sourceDTS is only ever set here, never cleared, when originalDTS is false.
         If originalDTS Then
@@ -253,7 +253,7 @@ errH:
 
     End Sub
 
-    Private Sub JuntarJobs_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub JuntarJobs_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles JuntarJobs.CheckedChanged
         On Error Resume Next
         ' With an empty job list the controls keep whatever state they had, even when the box is
         ' toggled.
@@ -392,7 +392,7 @@ errH:
         txtBitrateJobs.Text = bitS.ToString
     End Sub
 
-    Private Sub ajustarMatriz_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ajustarMatriz_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ajustarMatriz.MouseHover
         ' Each balloon is placed at a fixed offset from its control and hidden again on
         ' MouseLeave.
         BaloonToolTip1.Location = New Point(ajustarMatriz.Location.X + 120, ajustarMatriz.Location.Y + 240)
@@ -404,11 +404,11 @@ errH:
 
     End Sub
 
-    Private Sub ajustarMatriz_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ajustarMatriz_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ajustarMatriz.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub roba_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub roba_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles roba.MouseHover
         BaloonToolTip1.Location = New Point(roba.Location.X + 120, roba.Location.Y + 240)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("It does small conversions to find best QFactor", roba.Left + 120, roba.Top + 240, False)
@@ -417,11 +417,11 @@ errH:
         End If
     End Sub
 
-    Private Sub roba_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub roba_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles roba.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub EclCCE_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EclCCE_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles EclCCE.MouseHover
         BaloonToolTip1.Location = New Point(EclCCE.Location.X + 120, EclCCE.Location.Y + 230)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Use this in CCE old versions", EclCCE.Left + 120, EclCCE.Top + 230, False)
@@ -430,11 +430,11 @@ errH:
         End If
     End Sub
 
-    Private Sub EclCCE_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EclCCE_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EclCCE.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub qfactor_recomendado_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub qfactor_recomendado_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles qfactor_recomendado.MouseHover
         BaloonToolTip1.Location = New Point(qfactor_recomendado.Location.X + 120, qfactor_recomendado.Location.Y + 240)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Small values gives better result", qfactor_recomendado.Left + 120, qfactor_recomendado.Top + 240, False)
@@ -443,11 +443,11 @@ errH:
         End If
     End Sub
 
-    Private Sub qfactor_recomendado_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub qfactor_recomendado_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles qfactor_recomendado.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub Encoder_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Encoder_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Encoder.MouseHover
         BaloonToolTip1.Location = New Point(Encoder.Location.X + 150, Encoder.Location.Y + 60)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("CCE or HCEnc is the best choice", Encoder.Left + 150, Encoder.Top + 60, False)
@@ -456,11 +456,11 @@ errH:
         End If
     End Sub
 
-    Private Sub Encoder_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Encoder_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Encoder.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub matrix_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub matrix_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles matrix.MouseHover
         BaloonToolTip1.Location = New Point(matrix.Location.X + 120, matrix.Location.Y + 240)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Other than STANDARD can give better results", matrix.Left + 120, matrix.Top + 240, False)
@@ -469,11 +469,11 @@ errH:
         End If
     End Sub
 
-    Private Sub matrix_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub matrix_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles matrix.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub dropABit_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dropABit_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles dropABit.MouseHover
         BaloonToolTip1.Location = New Point(dropABit.Location.X + 150, dropABit.Location.Y + 60)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Don't change if you don't know", dropABit.Left + 150, dropABit.Top + 60, False)
@@ -482,11 +482,11 @@ errH:
         End If
     End Sub
 
-    Private Sub dropABit_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dropABit_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dropABit.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub AviMonitor_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub AviMonitor_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles AviMonitor.MouseHover
         BaloonToolTip1.Location = New Point(AviMonitor.Location.X + 120, AviMonitor.Location.Y + 300)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Shows a preview window during encoding", AviMonitor.Left + 120, AviMonitor.Top + 300, False)
@@ -495,11 +495,11 @@ errH:
         End If
     End Sub
 
-    Private Sub AviMonitor_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub AviMonitor_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles AviMonitor.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub interlaced_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub interlaced_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles interlaced.MouseHover
         BaloonToolTip1.Location = New Point(interlaced.Location.X + 120, interlaced.Location.Y + 300)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Interlaced TV/Video captures", interlaced.Left + 120, interlaced.Top + 300, False)
@@ -508,11 +508,11 @@ errH:
         End If
     End Sub
 
-    Private Sub interlaced_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub interlaced_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles interlaced.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub dualcore_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dualcore_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles dualcore.MouseHover
         BaloonToolTip1.Location = New Point(dualcore.Location.X + 120, dualcore.Location.Y + 300)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Simultaneous Audio/Video conversion", dualcore.Left + 120, dualcore.Top + 300, False)
@@ -521,11 +521,11 @@ errH:
         End If
     End Sub
 
-    Private Sub dualcore_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dualcore_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dualcore.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub legendasColadas_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub legendasColadas_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles legendasColadas.MouseHover
         BaloonToolTip1.Location = New Point(legendasColadas.Location.X + 110, legendasColadas.Location.Y + 50)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Most recommended method for subtitles", legendasColadas.Left + 110, legendasColadas.Top + 50, False)
@@ -534,11 +534,11 @@ errH:
         End If
     End Sub
 
-    Private Sub legendasColadas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub legendasColadas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles legendasColadas.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub useDic_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub useDic_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles useDic.MouseHover
         BaloonToolTip1.Location = New Point(useDic.Location.X + 110, useDic.Location.Y + 55)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Runtime Dictionary for Subtitles", useDic.Left + 110, useDic.Top + 55, False)
@@ -547,11 +547,11 @@ errH:
         End If
     End Sub
 
-    Private Sub useDic_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub useDic_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles useDic.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub tamanhoCaixa_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tamanhoCaixa_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles tamanhoCaixa.MouseHover
         BaloonToolTip1.Location = New Point(tamanhoCaixa.Location.X + 120, tamanhoCaixa.Location.Y + 290)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Increase +10 to put a outline box", tamanhoCaixa.Left + 120, tamanhoCaixa.Top + 290, True)
@@ -560,11 +560,11 @@ errH:
         End If
     End Sub
 
-    Private Sub tamanhoCaixa_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tamanhoCaixa_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tamanhoCaixa.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub principal1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal1.MouseHover
         BaloonToolTip1.Location = New Point(principal1.Location.X + 120, principal1.Location.Y + 300)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Don't change if you don't know", principal1.Left + 120, principal1.Top + 300, False)
@@ -573,11 +573,11 @@ errH:
         End If
     End Sub
 
-    Private Sub principal1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal1.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub principal2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal2.MouseHover
         BaloonToolTip1.Location = New Point(principal2.Location.X + 120, principal2.Location.Y + 300)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Don't change if you don't know", principal2.Left + 120, principal2.Top + 300, True)
@@ -586,11 +586,11 @@ errH:
         End If
     End Sub
 
-    Private Sub principal2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal2.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub usarVDUB_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usarVDUB_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles usarVDUB.MouseHover
         BaloonToolTip1.Location = New Point(usarVDUB.Location.X + 120, usarVDUB.Location.Y + 290)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Audio MP3-VBR to PCM format", usarVDUB.Left + 120, usarVDUB.Top + 290, False)
@@ -599,11 +599,11 @@ errH:
         End If
     End Sub
 
-    Private Sub usarVDUB_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usarVDUB_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles usarVDUB.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub dropBitrate_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dropBitrate_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles dropBitrate.MouseHover
         BaloonToolTip1.Location = New Point(dropBitrate.Location.X + 460, dropBitrate.Location.Y + 100)
         If language = "english" Then
             BaloonToolTip1.ShowBaloonToolTip("Higher bitrates may crash CCE in OPV (1 PASS)", dropBitrate.Left + 460, dropBitrate.Top + 90, True)
@@ -612,7 +612,7 @@ errH:
         End If
     End Sub
 
-    Private Sub dropBitrate_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dropBitrate_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dropBitrate.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 

@@ -9,7 +9,7 @@ Partial Public Class Form1
 
 #End Region
 
-    Private Sub subsize_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub subsize_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles subsize.MouseHover
         ' The balloon is placed 120 pixels right of and 290 pixels below the control, e.g. a
         ' control at (10, 20) gets it at (130, 310).
         BaloonToolTip1.Location = New Point(subsize.Location.X + 120, subsize.Location.Y + 290)
@@ -35,11 +35,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub subsize_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub subsize_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles subsize.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub margem_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub margem_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles margem.MouseHover
         BaloonToolTip1.Location = New Point(margem.Location.X + 120, margem.Location.Y + 290)
 
         If language = "english" Then
@@ -59,11 +59,11 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub margem_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub margem_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles margem.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub basicPAL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub basicPAL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles basicPAL.Click
         If basicPAL.Checked Then
             ' regiaoOutput index 0 is PAL and 1 is NTSC; the NTSC handler uses the same mapping.
             regiaoOutput.SelectedIndex = 0
@@ -72,7 +72,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub basicNTSC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub basicNTSC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles basicNTSC.Click
         If basicNTSC.Checked Then
             regiaoOutput.SelectedIndex = 1
         Else
@@ -80,7 +80,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub fastEncode_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub fastEncode_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles fastEncode.MouseHover
         BaloonToolTip1.Location = New Point(fastEncode.Location.X + 120, fastEncode.Location.Y + 80)
 
         If language = "english" Then
@@ -91,11 +91,11 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub fastEncode_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub fastEncode_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles fastEncode.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub JuntarJobs_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub JuntarJobs_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles JuntarJobs.MouseHover
         BaloonToolTip1.Location = New Point(JuntarJobs.Location.X + 700, JuntarJobs.Location.Y + 50)
 
         If language = "english" Then
@@ -106,11 +106,11 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub JuntarJobs_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub JuntarJobs_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles JuntarJobs.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub jobsList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub jobsList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles jobsList.DoubleClick
         ' mostrar job
 
         On Error Resume Next
@@ -155,7 +155,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub jobsList_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub jobsList_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles jobsList.MouseHover
         BaloonToolTip1.Location = New Point(jobsList.Location.X + 720, jobsList.Location.Y + 150)
 
         If language = "english" Then
@@ -166,7 +166,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub jobsList_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub jobsList_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles jobsList.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 

@@ -7,7 +7,7 @@ Partial Public Class Form1
     ''' Guesses a film title from a folder name, lets the user edit it, then opens a search in the
     ''' default browser. Needs at least one item in ListBox1.
     ''' </summary>
-    Private Sub vcdQual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub vcdQual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles vcdQual.Click
         Dim year As Integer
         Dim celp As String
         Dim m As String

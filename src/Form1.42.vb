@@ -20,12 +20,12 @@ Partial Public Class Form1
     'Jobs Structure
 #End Region
 
-    Private Sub ToolStripButton2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click
         Dim update As New update(language)
         update.Show()
     End Sub
 
-    Private Sub StereoUpmix_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub StereoUpmix_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles StereoUpmix.CheckedChanged
         ' Any failing line is skipped and the rest still run. The enabled states below are set
         ' even when a bitrate entry is missing from the list.
         On Error Resume Next
@@ -53,7 +53,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub StereoUpmix_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub StereoUpmix_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles StereoUpmix.EnabledChanged
         On Error Resume Next
         ' Keeps the same rule as the CheckedChanged handler: the method controls are on only while
         ' the box is both enabled and checked.
@@ -61,7 +61,7 @@ Partial Public Class Form1
         metodoUpmix.Enabled = (StereoUpmix.Enabled = True) And (StereoUpmix.Checked = True)
     End Sub
 
-    Private Sub fastEncode_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub fastEncode_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles fastEncode.CheckedChanged
         On Error Resume Next
         If fastEncode.Checked = True Then
             dropBitrate.SelectedIndex = dropBitrate.FindStringExact("8000")
@@ -70,7 +70,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub interlaced_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub interlaced_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles interlaced.CheckedChanged
         On Error Resume Next
         If interlaced.Checked = True Then
             ' Checking interlaced forces encoding method 1. Unchecking it leaves the current
@@ -79,7 +79,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub principal1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal1.SelectedIndexChanged
         ' Setting PriorityClass throws if the process has exited or its priority cannot be
         ' changed. The empty Catch drops the change without any notice.
         Try
@@ -104,7 +104,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub principal2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal2.SelectedIndexChanged
         Try
             If Not IsNothing(myProcess2) Then
                 Select Case principal2.SelectedIndex
@@ -124,7 +124,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub principal3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal3.MouseHover
         ' The balloon is placed at a fixed offset from the combo's position on the form, not next
         ' to the mouse.
         BaloonToolTip1.Location = New Point(principal3.Location.X + 120, principal3.Location.Y + 300)
@@ -132,11 +132,11 @@ Partial Public Class Form1
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("Don't change if you don't know", principal3.Left + 120, principal3.Top + 300, True) Else BaloonToolTip1.ShowBaloonToolTip("Não altere se não sabe", principal3.Left + 120, principal3.Top + 300, True)
     End Sub
 
-    Private Sub principal3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal3.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub principal3_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub principal3_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles principal3.SelectedIndexChanged
         Try
             ' principal3 and principal1 both set the priority of myProcess, so whichever combo was
             ' changed last decides it. Only principal2 drives myProcess2.
@@ -158,7 +158,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub JoinQFactor_Scroll(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub JoinQFactor_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles JoinQFactor.Scroll
         Dim i As Integer
         ' Precondition: job must hold at least as many entries as jobsList has items. This handler
         ' has no error trap, so a shorter array throws here.
@@ -191,77 +191,77 @@ Err:
         Return 10
     End Function
 
-    Private Sub matrixHCEnc_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub matrixHCEnc_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles matrixHCEnc.MouseHover
         BaloonToolTip1.Location = New Point(matrixHCEnc.Location.X + 140, matrixHCEnc.Location.Y + 240)
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("Other than STANDARD can give better results", matrixHCEnc.Left + 140, matrixHCEnc.Top + 240, False) Else BaloonToolTip1.ShowBaloonToolTip("Se diferente de STANDARD pode melhorar resultado", matrixHCEnc.Left + 140, matrixHCEnc.Top + 240, False)
     End Sub
 
-    Private Sub matrixHCEnc_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub matrixHCEnc_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles matrixHCEnc.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub StereoUpmix_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub StereoUpmix_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles StereoUpmix.MouseHover
         BaloonToolTip1.Location = New Point(StereoUpmix.Location.X + 130, StereoUpmix.Location.Y + 70)
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("Stereo to 5.1 Surround transformation", StereoUpmix.Left + 130, StereoUpmix.Top + 70, False) Else BaloonToolTip1.ShowBaloonToolTip("Transforma stereo para 5.1 surround", StereoUpmix.Left + 130, StereoUpmix.Top + 70, False)
     End Sub
 
-    Private Sub StereoUpmix_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub StereoUpmix_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles StereoUpmix.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub metodoUpmix_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub metodoUpmix_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles metodoUpmix.MouseHover
         BaloonToolTip1.Location = New Point(metodoUpmix.Location.X + 130, metodoUpmix.Location.Y + 70)
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("Select which is best for your ears", metodoUpmix.Left + 130, metodoUpmix.Top + 70, True) Else BaloonToolTip1.ShowBaloonToolTip("Escolher o que soar melhor nos ouvidos", metodoUpmix.Left + 130, metodoUpmix.Top + 70, True)
     End Sub
 
-    Private Sub metodoUpmix_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub metodoUpmix_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles metodoUpmix.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub pass1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass1.MouseHover
         BaloonToolTip1.Location = New Point(pass1.Location.X + 400, pass1.Location.Y + 140)
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("More passes gives better quality", pass1.Left + 400, pass1.Top + 140, False) Else BaloonToolTip1.ShowBaloonToolTip("Mais passagens dá mais qualidade", pass1.Left + 400, pass1.Top + 140, False)
     End Sub
 
-    Private Sub pass1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass1.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub pass2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass2.MouseHover
         ' All four pass buttons anchor the tip at pass1's position, so the balloon appears in the
         ' same place whichever one is hovered.
         BaloonToolTip1.Location = New Point(pass1.Location.X + 400, pass1.Location.Y + 140)
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("More passes gives better quality", pass1.Left + 400, pass1.Top + 140, False) Else BaloonToolTip1.ShowBaloonToolTip("Mais passagens dá mais qualidade", pass1.Left + 400, pass1.Top + 140, False)
     End Sub
 
-    Private Sub pass2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass2.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub pass3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass3.MouseHover
         BaloonToolTip1.Location = New Point(pass1.Location.X + 400, pass1.Location.Y + 140)
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("More passes gives better quality", pass1.Left + 400, pass1.Top + 140, False) Else BaloonToolTip1.ShowBaloonToolTip("Mais passagens dá mais qualidade", pass1.Left + 400, pass1.Top + 140, False)
     End Sub
 
-    Private Sub pass3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass3.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub pass4_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass4_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass4.MouseHover
         BaloonToolTip1.Location = New Point(pass1.Location.X + 400, pass1.Location.Y + 140)
         If language = "english" Then BaloonToolTip1.ShowBaloonToolTip("More passes gives better quality", pass1.Left + 400, pass1.Top + 140, False) Else BaloonToolTip1.ShowBaloonToolTip("Mais passagens dá mais qualidade", pass1.Left + 400, pass1.Top + 140, False)
     End Sub
 
-    Private Sub pass4_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pass4_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pass4.MouseLeave
         BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub youtube_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub youtube_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles youtube.Click
         Dim youtube As New vbYouTube
         youtube.Show()
     End Sub
 
-    Private Sub legendasColadas_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub legendasColadas_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles legendasColadas.CheckedChanged
         If legendasColadas.Checked = True Then
             'enabled - nao qnd legdascoladas = true
             Label12.Enabled = False

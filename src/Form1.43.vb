@@ -9,7 +9,7 @@ Partial Public Class Form1
     ''' Builds a search title from the first queued file name, lets the user edit it, then opens the
     ''' subtitle search for it in the default browser.
     ''' </summary>
-    Private Sub legendasDivX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub legendasDivX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles legendasDivX.Click
         ' Any runtime error, including a failed browser launch, jumps to the end and leaves the
         ' handler without a message.
         On Error GoTo here

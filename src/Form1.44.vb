@@ -220,7 +220,7 @@ Partial Public Class Form1
         Dim erro As Boolean
     End Structure
 
-    Private Sub QuantCHAR_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub QuantCHAR_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles QuantCHAR.MouseHover
         ' The balloon's Location and the coordinates given to ShowBaloonToolTip are both the
         ' control position plus the same offset (120, 240). Location.X/Y and Left/Top are the same
         ' values, so change both offsets together or the two positions disagree.
@@ -234,11 +234,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub QuantCHAR_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub QuantCHAR_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles QuantCHAR.MouseLeave
         Me.BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub boostStereo_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub boostStereo_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles boostStereo.MouseHover
         ' The audio checkboxes use a smaller vertical offset (70) than the combo boxes (240 or
         ' 300), so each hint lands near its own control.
         Me.BaloonToolTip1.Location = New Point(Me.boostStereo.Location.X + 130, Me.boostStereo.Location.Y + 70)
@@ -249,11 +249,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub boostStereo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub boostStereo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles boostStereo.MouseLeave
         Me.BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub boostAC3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub boostAC3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles boostAC3.MouseHover
         Me.BaloonToolTip1.Location = New Point(Me.boostAC3.Location.X + 130, Me.boostAC3.Location.Y + 70)
         If language = "english" Then
             Me.BaloonToolTip1.ShowBaloonToolTip("Volume increase/gain", Me.boostAC3.Left + 130, Me.boostAC3.Top + 70, False)
@@ -262,31 +262,31 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub boostAC3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub boostAC3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles boostAC3.MouseLeave
         Me.BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub Button13_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button13_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDefs.Click
         ' Me and the current menu settings are handed to the dialog. ShowDialog blocks until it
         ' closes, so nothing after this line runs while templates are being edited.
         Dim t As New JTemplates(language, Me, jobsMenuDefs)
         t.ShowDialog()
     End Sub
 
-    Private Sub jobsMenu_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub jobsMenu_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles jobsMenu.CheckedChanged
         ' Menu templates can only be edited while menus are enabled for the job. Unticking
         ' jobsMenu disables the button immediately.
         menuDefs.Enabled = jobsMenu.Checked
     End Sub
 
 
-    Private Sub matrixHCEnc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub matrixHCEnc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles matrixHCEnc.SelectedIndexChanged
         ' A different HCEnc matrix changes the bitrate figures, so they are recalculated as soon
         ' as the selection changes.
         calcBitrate()
     End Sub
 
-    Private Sub HCQuant_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HCQuant_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles HCQuant.MouseHover
         Me.BaloonToolTip1.Location = New Point(Me.HCQuant.Location.X + 140, Me.HCQuant.Location.Y + 240)
         If language = "english" Then
             Me.BaloonToolTip1.ShowBaloonToolTip("Afects Quality / DVD size", Me.HCQuant.Left + 140, Me.HCQuant.Top + 240, False)
@@ -295,11 +295,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub HCQuant_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HCQuant_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles HCQuant.MouseLeave
         Me.BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub overscan_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub overscan_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles overscan.MouseHover
         ' This offset (120, 300) must match the one passed to ShowBaloonToolTip below.
         Me.BaloonToolTip1.Location = New Point(Me.overscan.Location.X + 120, Me.overscan.Location.Y + 300)
         If language = "english" Then
@@ -309,11 +309,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub overscan_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub overscan_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles overscan.MouseLeave
         Me.BaloonToolTip1.Hide()
     End Sub
 
-    Private Sub showScript_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub showScript_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles showScript.MouseHover
         ' This offset (120, 300) must match the one passed to ShowBaloonToolTip below.
         Me.BaloonToolTip1.Location = New Point(Me.showScript.Location.X + 120, Me.showScript.Location.Y + 300)
         If language = "english" Then
@@ -324,7 +324,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub showScript_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub showScript_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles showScript.MouseLeave
         Me.BaloonToolTip1.Hide()
     End Sub
 End Class

@@ -333,7 +333,7 @@ verificarLegenda:
 
    End Sub
 
-   Private Sub fonteLegendas_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+   Private Sub fonteLegendas_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles fonteLegendas.SelectedIndexChanged
       On Error Resume Next
       Dim sysFont As System.Drawing.Font
       Dim StringSelected As String

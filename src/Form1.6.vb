@@ -6,7 +6,7 @@ Imports System.Runtime.InteropServices
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim IsOpened As Boolean
         Dim videoFilter As String = "Video (AVI;MPG;MPEG;MP4;RM;RMVB;WMV;MKV;FLV)|*.AVI;*.MPG;*.MPEG;*.MP4;*.RM;*.RMVB;*.WMV;*.MKV;*FLV"
 

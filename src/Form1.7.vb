@@ -256,7 +256,7 @@ FIM:
     ''' first subtitle is MicroDVD, then recover mode already has one. Any of them shows a warning
     ''' and stops before the file dialog opens.
     ''' </summary>
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         On Error Resume Next
 
         Dim legendaAdd As Boolean = False
@@ -377,7 +377,7 @@ FIM:
     ''' Removes the selected subtitle. The selected node's Index is used as the position in both
     ''' TreeView2 and ListBox2, so the two must stay in step.
     ''' </summary>
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         On Error Resume Next
         If TreeView2.SelectedNode Is Nothing Then
             Exit Sub

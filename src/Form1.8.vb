@@ -43,7 +43,7 @@ Partial Public Class Form1
         FileSystemName = Temp
     End Function
 
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Dim res As Boolean
         Dim msgTexto As String
         Dim nomeSistema As String
