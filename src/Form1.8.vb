@@ -12,6 +12,7 @@ Partial Public Class Form1
 
 
     Public Function FileSystemName(ByVal Drive As String) As String
+        On Error Resume Next
 
         Dim FileSystem As String
         Dim VolumeName As String
