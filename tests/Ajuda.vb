@@ -12,7 +12,10 @@ Module Ajuda
 
     Public ReadOnly Pasta As String = Application.StartupPath
 
-    Public Function NovoForm1() As AVI2ISO.Form1
+    ''' <summary>Form1 as ModMain starts it, with these command-line arguments (the runner's own are not the program's).</summary>
+    Public Function NovoForm1(ByVal ParamArray argumentos() As String) As AVI2ISO.Form1
+        Dim aplicacao As Object = GetType(AVI2ISO.Form1).Assembly.GetType("AVI2ISO.My.MyProject").GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        aplicacao.GetType().GetProperty("InternalCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(aplicacao, New ObjectModel.ReadOnlyCollection(Of String)(argumentos))
         If fechador Is Nothing Then
             fechador = New Timer With {.Interval = 100}
             fechador.Start()
