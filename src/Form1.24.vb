@@ -333,6 +333,7 @@ er:
         Try
             myProcess2.StartInfo.FileName = proc.programa
             myProcess2.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess2.StartInfo)
             Dim hide As Boolean = proc.hide
             If hide Then
                 myProcess2.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -384,6 +385,7 @@ er:
 
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
 
             Dim hide As Boolean = proc.hide
             If hide Then
@@ -437,6 +439,7 @@ er:
         Try
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
 
             Dim hide As Boolean = proc.hide
             If hide Then
@@ -487,6 +490,7 @@ er:
         Try
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
             Dim hide As Boolean = proc.hide
             If hide Then
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -514,6 +518,7 @@ er:
         Try
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
             Dim hide As Boolean = proc.hide
             If hide Then
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden

@@ -432,6 +432,7 @@ labela:
             ' text is never empty, so the callers' retry on an empty result does not run.
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
             myProcess.StartInfo.CreateNoWindow = True
             myProcess.StartInfo.UseShellExecute = False
             myProcess.StartInfo.RedirectStandardOutput = True

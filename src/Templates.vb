@@ -203,6 +203,7 @@ Public Class Templates
             myProcess.StartInfo.FileName = proc.programa
 
             myProcess.StartInfo.Arguments = proc.args
+            Form1.comandoWindows(myProcess.StartInfo)
             If (proc.hide) Then
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             Else
