@@ -364,6 +364,7 @@ er:
         Try
             myProcess2.StartInfo.FileName = proc.programa
             myProcess2.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess2.StartInfo)
             Dim hide As Boolean = proc.hide
             If hide Then
                 myProcess2.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -415,6 +416,7 @@ er:
 
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
 
             Dim hide As Boolean = proc.hide
             If hide Then
@@ -468,6 +470,7 @@ er:
         Try
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
 
             Dim hide As Boolean = proc.hide
             If hide Then
@@ -518,6 +521,7 @@ er:
         Try
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
             Dim hide As Boolean = proc.hide
             If hide Then
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -545,6 +549,7 @@ er:
         Try
             myProcess.StartInfo.FileName = proc.programa
             myProcess.StartInfo.Arguments = proc.args
+            comandoWindows(myProcess.StartInfo)
             Dim hide As Boolean = proc.hide
             If hide Then
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
