@@ -397,7 +397,8 @@ errorHandler:
 
         Dim diskInfo() As IO.DriveInfo = IO.DriveInfo.GetDrives()
         Dim drive As IO.DriveInfo
-        Dim workPath As String = Strings.Left(WorkingPath, 3)
+        ' The root of the working folder's drive: "C:\" on Windows, "/" here.
+        Dim workPath As String = IO.Path.GetPathRoot(IO.Path.GetFullPath(WorkingPath))
 
         For Each drive In diskInfo
             If drive.Name.Equals(workPath) Then
