@@ -196,11 +196,11 @@ Partial Public Class Form1
 
         Dim sourceTo_avs As String
 
-        ' For badResolution, JoinBadResAudios supplies the clip and the frame rate is adjusted
+        ' For badResolution, JoinBadResVideos supplies the clip and the frame rate is adjusted
         ' here. Otherwise JoinScripts supplies it as is.
         If badResolution Then
 
-            sourceTo_avs = Me.JoinBadResAudios(True) & Chr(13) & Chr(10)
+            sourceTo_avs = Me.JoinBadResVideos(True) & Chr(13) & Chr(10)
 
 
             ' Index 0 is the output that forces 25 fps. An NTSC source gets AssumeFPS(25,true)

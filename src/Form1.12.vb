@@ -22,7 +22,7 @@ Partial Public Class Form1
 
 
         If badResolution Then
-            TempScriptH = JoinBadResAudios(True) + vbCrLf
+            TempScriptH = JoinBadResVideos(True) + vbCrLf
             If otherThanAVI Then
                 ' In this branch only MKV sources get a frame-rate change. Other non-AVI types
                 ' keep their timing.
@@ -117,7 +117,7 @@ Partial Public Class Form1
         newVideo = AviFiles(0, 0)
 
         If badResolution Then
-            TempScriptH = JoinBadResAudios(True) + vbCrLf
+            TempScriptH = JoinBadResVideos(True) + vbCrLf
             If otherThanAVI Then
                 If VideoGen.tipo = "MKV" Then
                     If regiaoOutput.SelectedIndex = 0 Then

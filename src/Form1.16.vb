@@ -156,10 +156,10 @@ L0:
             scriptAvs = scriptAvs & "LoadPlugin(""" & startupfolder & "DVDAuthor\avsmon25a.dll"")" & vbCrLf
             scriptAvs = scriptAvs & "Import(""" & startupfolder & "DVDAuthor\resize.avsi"")" & vbCrLf
 
-            ' With mixed resolutions, the text from JoinBadResFFMPEG replaces the single-file
+            ' With mixed resolutions, the text from JoinBadResVideos replaces the single-file
             ' DirectShowSource line.
             If badResolution = True Then
-                scriptAvs = scriptAvs & JoinBadResFFMPEG(False) & vbCrLf
+                scriptAvs = scriptAvs & JoinBadResVideos(False) & vbCrLf
             Else
                 scriptAvs = scriptAvs & "DirectShowSource(""" & firstAviFile & """,audio=false)" & vbCrLf
             End If
@@ -262,7 +262,7 @@ L0:
                     scriptAvs = scriptAvs & "Import(""" & startupfolder & "DVDAuthor\resize.avsi"")" & vbCrLf
 
                     If badResolution = True Then
-                        scriptAvs = scriptAvs & JoinBadResFFMPEG(False) & vbCrLf
+                        scriptAvs = scriptAvs & JoinBadResVideos(False) & vbCrLf
                     Else
                         scriptAvs = scriptAvs & "DirectShowSource(""" & firstAviFile & """,audio=false)" & vbCrLf
                     End If
@@ -331,7 +331,7 @@ L0:
                     scriptAvs = scriptAvs & "Import(""" & startupfolder & "DVDAuthor\resize.avsi"")" & vbCrLf
 
                     If badResolution = True Then
-                        scriptAvs = scriptAvs & JoinBadResFFMPEG(False) & vbCrLf
+                        scriptAvs = scriptAvs & JoinBadResVideos(False) & vbCrLf
                     Else
                         scriptAvs = scriptAvs & "DirectShowSource(""" & firstAviFile & """,audio=false)" & vbCrLf
                     End If
@@ -396,7 +396,7 @@ L0:
                     scriptAvs = scriptAvs & "Import(""" & startupfolder & "DVDAuthor\resize.avsi"")" & vbCrLf
 
                     If badResolution = True Then
-                        scriptAvs = scriptAvs & JoinBadResFFMPEG(False) & vbCrLf
+                        scriptAvs = scriptAvs & JoinBadResVideos(False) & vbCrLf
                     Else
                         scriptAvs = scriptAvs & "DirectShowSource(""" & firstAviFile & """,audio=false)" & vbCrLf
                     End If
@@ -466,7 +466,7 @@ L0:
                 scriptAvs = scriptAvs & "Import(""" & startupfolder & "DVDAuthor\resize.avsi"")" & vbCrLf
 
                 If badResolution = True Then
-                    scriptAvs = scriptAvs & JoinBadResFFMPEG(False) & vbCrLf
+                    scriptAvs = scriptAvs & JoinBadResVideos(False) & vbCrLf
                 Else
                     scriptAvs = scriptAvs & "DirectShowSource(""" & firstAviFile & """,audio=false)" & vbCrLf
                 End If

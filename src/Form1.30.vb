@@ -194,7 +194,7 @@ Partial Public Class Form1
                 If badResolution Then
                     txt = txt & JoinBadResVideos(False) & vbCrLf
                 Else
-                    txt = txt & juntarScripts() & vbCrLf
+                    txt = txt & JoinScripts() & vbCrLf
                 End If
 
                 ' The trial encodes only frames 4000 to 8000, while #VIDDURATION# above was taken
@@ -260,7 +260,7 @@ Partial Public Class Form1
                 If badResolution Then
                     txt = txt & JoinBadResVideos(False) & vbCrLf
                 Else
-                    txt = txt & juntarScripts() & vbCrLf
+                    txt = txt & JoinScripts() & vbCrLf
                 End If
 
                 txt = txt & "Trim(4000,8000)" & vbCrLf
@@ -319,7 +319,7 @@ Partial Public Class Form1
                 If badResolution Then
                     txt = txt & JoinBadResVideos(False) & vbCrLf
                 Else
-                    txt = txt & juntarScripts() & vbCrLf
+                    txt = txt & JoinScripts() & vbCrLf
                 End If
 
                 txt = txt & "Trim(4000,8000)" & vbCrLf
@@ -380,7 +380,7 @@ Partial Public Class Form1
             If badResolution Then
                 txt = txt & JoinBadResVideos(False) & vbCrLf
             Else
-                txt = txt & juntarScripts() & vbCrLf
+                txt = txt & JoinScripts() & vbCrLf
             End If
 
             txt = txt & "Trim(4000,8000)" & vbCrLf

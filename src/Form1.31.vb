@@ -167,7 +167,7 @@ Partial Public Class Form1
                 If badResolution = True Then
                     temp = temp & JoinBadResVideos(False) & vbCrLf
                 Else
-                    temp = temp & juntarScripts() & vbCrLf
+                    temp = temp & JoinScripts() & vbCrLf
                 End If
 
 
@@ -240,7 +240,7 @@ Partial Public Class Form1
                 If badResolution = True Then
                     temp = temp & JoinBadResVideos(False) & vbCrLf
                 Else
-                    temp = temp & juntarScripts() & vbCrLf
+                    temp = temp & JoinScripts() & vbCrLf
                 End If
 
                 temp = temp & "Trim(4000,8000)" & vbCrLf
@@ -304,7 +304,7 @@ Partial Public Class Form1
                 If badResolution = True Then
                     temp = temp & JoinBadResVideos(False) & vbCrLf
                 Else
-                    temp = temp & juntarScripts() & vbCrLf
+                    temp = temp & JoinScripts() & vbCrLf
                 End If
 
 
@@ -376,7 +376,7 @@ Partial Public Class Form1
             If badResolution = True Then
                 temp = temp & JoinBadResVideos(False) & vbCrLf
             Else
-                temp = temp & juntarScripts() & vbCrLf
+                temp = temp & JoinScripts() & vbCrLf
             End If
 
             temp = temp & "Trim(4000,8000)" & vbCrLf

@@ -32,16 +32,6 @@ Public Class DVDRip
 End Class
 
 Partial Public Class Form1
-    Private Function JoinScripts() As String
-    End Function
-    Private Function juntarScripts() As String
-    End Function
-    Private Function JoinBadResVideos(ByVal x As Boolean) As String
-    End Function
-    Private Function JoinBadResAudios(ByVal x As Boolean) As String
-    End Function
-    Private Function JoinBadResFFMPEG(ByVal x As Boolean) As String
-    End Function
     Private Function getCLSID_1() As String
     End Function
     Private Function getCLSID_2() As String
