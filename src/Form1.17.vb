@@ -19,16 +19,12 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' Builds script.avs in WorkingPath for the current source type, region, template and picture
-    ''' settings, then starts QuEnc to encode it to video.mpv. Every direct source call below passes
-    ''' audio=false and the encoder gets -mpeg2mux noaudio, so only video is produced here.
+    ''' Writes script.avs through criarScriptAVS, then starts QuEnc to encode it to video.mpv. The
+    ''' encoder gets -mpeg2mux noaudio, so only video is produced here. FreeEnc (encoder 3) is run
+    ''' from here too, with its switches written with a slash.
     ''' </summary>
     Private Sub Trata_QuENC()
-        Dim AviFullpath As String = ""
-        Dim AVSScript As String = ""
         Dim opt As String
-        Dim Descarga As String = ""
-        Dim ResizeMethod As String = ""
 
         Dim OptionInterlace, OptionTrellis, OptionBQ, OptionEQ As String
         OptionInterlace = ""
@@ -40,11 +36,6 @@ Partial Public Class Form1
         ' long path, which is quoted on the command line either way.
         VideoFile = GetDosPath(WorkingPath & "video.mpv")
         If VideoFile = ("") Then VideoFile = WorkingPath & "video.mpv"
-        ' Only the first entry of AviFiles is read here, and GetFullPath resolves it against the
-        ' current directory if it is relative. Further files reach the script only through
-        ' JoinScripts or JoinBadResVideos.
-        AviFullpath = AviFiles(0, 0)
-        AviFullpath = System.IO.Path.GetFullPath(AviFullpath)
 
         ' Encoder index 3 gets slash-style switches and every other index gets dash-style ones.
         ' Each value keeps a leading and a trailing space because it is pasted between fixed
@@ -94,6 +85,79 @@ Partial Public Class Form1
             End If
 
         End If
+
+        criarScriptAVS()
+
+        opt = ""
+
+        ' pass1 selects -vbr -1 and otherwise -vbr -2; the rest of the command line is the same.
+        ' The markers between # signs are placeholders that are replaced below.
+        If (pass1.Checked) Then
+            opt = " -i #AVS# -o #OUTPUT# -b #BITRATE# -maxbitrate #MAXB# -priority 3 -dc 10 -vbr -1 -mpeg2mux noaudio" & OptionInterlace & OptionTrellis & OptionBQ & OptionEQ & "-tff -noscene -aspectratio #RATIO# -auto -close"
+        Else
+            opt = " -i #AVS# -o #OUTPUT# -b #BITRATE# -maxbitrate #MAXB# -priority 3 -dc 10 -vbr -2 -mpeg2mux noaudio" & OptionInterlace & OptionTrellis & OptionBQ & OptionEQ & "-tff -noscene -aspectratio #RATIO# -auto -close"
+        End If
+        ' FreeEnc takes the same switches, written with a slash like the options above; the
+        ' values (-1, -2) keep their sign.
+        If Encoder.SelectedIndex = 3 Then opt = System.Text.RegularExpressions.Regex.Replace(opt, " -([a-z])", " /$1")
+
+        ' Both paths are quoted because WorkingPath may contain spaces.
+        opt = Replace(opt, "#AVS#", """" & WorkingPath & "script.avs" & """")
+        opt = Replace(opt, "#OUTPUT#", """" & VideoFile & """")
+        ' The jobs bitrate is used only when jobs exist, JuntarJobs is checked and its box is not
+        ' empty; otherwise txtBitrate is used. Both texts are inserted exactly as typed.
+        If jobsList.Items.Count > 0 And JuntarJobs.Checked And Not txtBitrateJobs.Text = "" Then
+            opt = Replace(opt, "#BITRATE#", txtBitrateJobs.Text)
+        Else
+            opt = Replace(opt, "#BITRATE#", txtBitrate.Text)
+        End If
+        opt = Replace(opt, "#MAXB#", maxbitrate)
+        ' A widescreen value of 0 gives 4:3 and 1 gives 16:9. Any other value, including the
+        ' negative source-shape value, takes source_widescreen, where 0 gives 4:3 and anything
+        ' else gives 16:9.
+        Select Case opcoesDVD.widescreen  ', 4:3, 16:9 ou Source
+            Case 0
+                opt = Replace(opt, "#RATIO#", "4:3")
+            Case 1
+                opt = Replace(opt, "#RATIO#", "16:9")
+            Case Else 'source
+                If opcoesDVD.source_widescreen = 0 Then
+
+                    opt = Replace(opt, "#RATIO#", "4:3")
+                Else
+                    opt = Replace(opt, "#RATIO#", "16:9")
+                End If
+
+        End Select
+        ' QuEnc.exe and FreeEnc.exe are expected in the FreeEnc folder under startupfolder.
+        ' Setting hide to False leaves the encoder window visible.
+        If Encoder.SelectedIndex = 3 Then
+            processo.programa = startupfolder & "FreeEnc\FreeEnc.exe"
+        Else
+            processo.programa = startupfolder & "FreeEnc\QuEnc.exe"
+        End If
+        processo.args = opt
+        processo.hide = False
+        startProcess(processo, False)
+
+    End Sub
+
+    ''' <summary>
+    ''' Builds script.avs in WorkingPath for the current source type, region, template and picture
+    ''' settings: the script that QuEnc, FreeEnc, HCEnc and the CCE job lists read. Every direct
+    ''' source call below passes audio=false.
+    ''' </summary>
+    Private Sub criarScriptAVS()
+        Dim AviFullpath As String = ""
+        Dim AVSScript As String = ""
+        Dim Descarga As String = ""
+        Dim ResizeMethod As String = ""
+
+        ' Only the first entry of AviFiles is read here, and GetFullPath resolves it against the
+        ' current directory if it is relative. Further files reach the script only through
+        ' JoinScripts or JoinBadResVideos.
+        AviFullpath = AviFiles(0, 0)
+        AviFullpath = System.IO.Path.GetFullPath(AviFullpath)
 
 
         AVSScript = ""
@@ -1056,52 +1120,6 @@ Partial Public Class Form1
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-
-        opt = ""
-
-        ' pass1 selects -vbr -1 and otherwise -vbr -2; the rest of the command line is the same.
-        ' The markers between # signs are placeholders that are replaced below.
-        If (pass1.Checked) Then
-            opt = " -i #AVS# -o #OUTPUT# -b #BITRATE# -maxbitrate #MAXB# -priority 3 -dc 10 -vbr -1 -mpeg2mux noaudio" & OptionInterlace & OptionTrellis & OptionBQ & OptionEQ & "-tff -noscene -aspectratio #RATIO# -auto -close"
-        Else
-            opt = " -i #AVS# -o #OUTPUT# -b #BITRATE# -maxbitrate #MAXB# -priority 3 -dc 10 -vbr -2 -mpeg2mux noaudio" & OptionInterlace & OptionTrellis & OptionBQ & OptionEQ & "-tff -noscene -aspectratio #RATIO# -auto -close"
-        End If
-
-        ' Both paths are quoted because WorkingPath may contain spaces.
-        opt = Replace(opt, "#AVS#", """" & WorkingPath & "script.avs" & """")
-        opt = Replace(opt, "#OUTPUT#", """" & VideoFile & """")
-        ' The jobs bitrate is used only when jobs exist, JuntarJobs is checked and its box is not
-        ' empty; otherwise txtBitrate is used. Both texts are inserted exactly as typed.
-        If jobsList.Items.Count > 0 And JuntarJobs.Checked And Not txtBitrateJobs.Text = "" Then
-            opt = Replace(opt, "#BITRATE#", txtBitrateJobs.Text)
-        Else
-            opt = Replace(opt, "#BITRATE#", txtBitrate.Text)
-        End If
-        opt = Replace(opt, "#MAXB#", maxbitrate)
-        ' A widescreen value of 0 gives 4:3 and 1 gives 16:9. Any other value, including the
-        ' negative source-shape value, takes source_widescreen, where 0 gives 4:3 and anything
-        ' else gives 16:9.
-        Select Case opcoesDVD.widescreen  ', 4:3, 16:9 ou Source
-            Case 0
-                opt = Replace(opt, "#RATIO#", "4:3")
-            Case 1
-                opt = Replace(opt, "#RATIO#", "16:9")
-            Case Else 'source
-                If opcoesDVD.source_widescreen = 0 Then
-
-                    opt = Replace(opt, "#RATIO#", "4:3")
-                Else
-                    opt = Replace(opt, "#RATIO#", "16:9")
-                End If
-
-        End Select
-        ' QuEnc.exe is expected in the FreeEnc folder under startupfolder. Setting hide to False
-        ' leaves the encoder window visible.
-        processo.programa = startupfolder & "FreeEnc\QuEnc.exe"
-        processo.args = opt
-        processo.hide = False
-        startProcess(processo, False)
-
     End Sub
 
 #End Region

@@ -30,31 +30,6 @@ Public Class DVDRip
     Public Sub New(ByVal d As Form1.rsDefs, ByVal lang As String)
     End Sub
 End Class
-
-Partial Public Class Form1
-    Private Function getCLSID_1() As String
-    End Function
-    Private Function getCLSID_2() As String
-    End Function
-    Private Sub prepareECL_SP1()
-    End Sub
-    Private Sub prepareECL_SP1_Other()
-    End Sub
-    Private Sub prepareECL_SP1_MKV()
-    End Sub
-    Private Sub prepareECL_SP1_upmix()
-    End Sub
-    Private Sub prepareECL_SP2()
-    End Sub
-    Private Sub prepareECL_SP2_Other()
-    End Sub
-    Private Sub prepareECL_SP2_upmix()
-    End Sub
-    Private Sub Trata_FreeEnc()
-    End Sub
-    Private Sub Trata_HCEnc()
-    End Sub
-End Class
 Namespace My.Resources
     Friend Module Resources
         Friend ReadOnly Property FLGPORT As System.Drawing.Bitmap
