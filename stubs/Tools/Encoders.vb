@@ -5,9 +5,10 @@ Imports System.Text.RegularExpressions
 Module Encoders
 
     ' The value after an option ("-o file"), or "".
+    ' An option is written -name, or /name as FreeEnc takes it.
     Private Function Opcao(ByVal args As IList(Of String), ByVal nome As String) As String
         For i As Integer = 0 To args.Count - 2
-            If args(i).ToLower() = nome Then Return args(i + 1)
+            If args(i).ToLower().Replace("/", "-") = nome Then Return args(i + 1)
         Next
         Return ""
     End Function
@@ -63,7 +64,7 @@ Module Encoders
         Return Mpeg2(New Fonte(Opcao(args, "-i")), Opcao(args, "-o"), Num(Opcao(args, "-b")), Num(Opcao(args, "-maxbitrate")), Aspecto(Opcao(args, "-aspectratio")))
     End Function
 
-    ' HCenc -ini file.ini (lines "*INFILE x.avs", "*OUTFILE y.m2v", "*BITRATE", "*MAXBITRATE", "*ASPECT"),
+    ' HCenc -ini file.ini (lines "*INFILE x.avs", "*OUTFILE y.m2v", "*BITRATE", "*MAXBITRATE", "*ASPECTRATIO"),
     ' or the same given as -i -o -b -maxbitrate -aspectratio.
     Function HcEnc(ByVal args() As String) As Integer
         Dim v As New Dictionary(Of String, String)
@@ -73,11 +74,11 @@ Module Encoders
                 If m.Success Then v("-" & m.Groups(1).Value.ToLower()) = m.Groups(2).Value.Trim()
             Next
         End If
-        For Each par As String() In {({"-infile", "-i"}), ({"-outfile", "-o"}), ({"-bitrate", "-b"}), ({"-maxbitrate", "-maxbitrate"}), ({"-aspect", "-aspectratio"})}
+        For Each par As String() In {({"-infile", "-i"}), ({"-outfile", "-o"}), ({"-bitrate", "-b"}), ({"-maxbitrate", "-maxbitrate"}), ({"-aspectratio", "-aspectratio"})}
             If Opcao(args, par(1)) <> "" Then v(par(0)) = Opcao(args, par(1))
             If Not v.ContainsKey(par(0)) Then v(par(0)) = ""
         Next
-        Return Mpeg2(New Fonte(v("-infile")), v("-outfile"), Num(v("-bitrate")), Num(v("-maxbitrate")), Aspecto(v("-aspect")))
+        Return Mpeg2(New Fonte(v("-infile")), v("-outfile"), Num(v("-bitrate")), Num(v("-maxbitrate")), Aspecto(v("-aspectratio")))
     End Function
 
     ' ConvertXtoDvd project.XtoDVD /auto=true /close: the project names the AviSynth script; the DVD
