@@ -84,4 +84,13 @@ Module Ajuda
         Return ficheiro
     End Function
 
+    ''' <summary>The file list of an ISO image (isoinfo).</summary>
+    Public Function ListaIso(ByVal iso As String) As String
+        Dim info As New ProcessStartInfo("isoinfo", "-l -i """ & iso & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim p As Process = Process.Start(info)
+        Dim saida As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return saida
+    End Function
+
 End Module

@@ -13,10 +13,11 @@ Public Class ConversaoTests
             f.Button5.PerformClick()
             Assert.True(Esperar(Function() f.Thread1 IsNot Nothing AndAlso Not f.Thread1.IsAlive, 300))
             Dim relatorio As String = String.Join(vbLf, f.statusLista.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
-            Console.WriteLine(relatorio)
-            Console.WriteLine("AVIFILES=" & CType(Campo(f, "AviFiles"), String(,))(0, 0) & " caixas=" & String.Join("/", Caixas))
-            Console.WriteLine(String.Join(vbLf, IO.Directory.GetFileSystemEntries(trabalho)))
-            Assert.True(IO.File.Exists(IO.Path.Combine(trabalho, "DVDImage.iso")), relatorio)
+            Assert.DoesNotContain("ERRO", relatorio)
+            ' The image holds the DVD-Video that dvdauthor made from the encoded streams.
+            Assert.Contains("VTS_01_1.VOB", ListaIso(IO.Path.Combine(trabalho, "DVDImage.iso")))
+            ' The form is given back.
+            Assert.True(f.Button5.Enabled)
         Finally
             f.Close()
         End Try
