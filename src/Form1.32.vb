@@ -525,6 +525,13 @@ labela:
                     resINI = VideoGen.VideoSize
                 End If
 
+                ' This file's frame rate, for the join check that follows; the first file's is
+                ' kept in otherRateINI.
+                pos1 = InStr(pos0, GSPOT.Text, "Frame rate")
+                pos2 = InStr(pos1, GSPOT.Text, vbCrLf)
+                VideoGen.FrameRate = Trim(Split(Mid(GSPOT.Text, pos1, pos2 - pos1 - 1), ":")(1))
+                If otherRateINI = "" Then otherRateINI = VideoGen.FrameRate
+
                 'for error 55
                 pos1 = InStr(1, GSPOT.Text, "PlayTime")
                 pos2 = InStr(pos1, GSPOT.Text, vbCrLf)
