@@ -326,11 +326,9 @@ Partial Public Class Form1
 Legendas:
         openDialog.RestoreDirectory = False
 
-        ' Only the file name is kept here, so File.Exists looks in the current directory. With
-        ' RestoreDirectory False, the dialog may leave that directory at the folder the video was
-        ' picked from. The .srt file wins over the .sub file.
-        sbFolder = Path.GetFileNameWithoutExtension(openDialog.FileName) & ".srt"
-        sbFilename = Path.GetFileNameWithoutExtension(openDialog.FileName) & ".sub"
+        ' A subtitle of the same name beside the video is taken, the .srt before the .sub.
+        sbFolder = Path.ChangeExtension(openDialog.FileName, ".srt")
+        sbFilename = Path.ChangeExtension(openDialog.FileName, ".sub")
 
         If File.Exists(sbFolder) Then
             adicionarLegenda(Path.GetFullPath(sbFolder))
