@@ -716,12 +716,14 @@ saida:
         ' The language is stored first, then the whole application restarts instead of relabelling
         ' the open form.
         language = "english"
+        guardarPreferencias()
         Application.Restart()
 
     End Sub
 
     Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
         language = "portuguese"
+        guardarPreferencias()
         Application.Restart()
 
     End Sub
