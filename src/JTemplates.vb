@@ -4,6 +4,7 @@
 ''' </summary>
 Public Class JTemplates
     Private Sub JTemplates_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        On Error Resume Next
         If jobsM.pathImagem IsNot Nothing Then
             CapsImagem.Image = Image.FromFile(jobsM.pathImagem)
         End If
