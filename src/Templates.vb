@@ -760,6 +760,7 @@ ERRO_BTN:
     End Sub
 
     Private Sub carregarTotalFrames()
+        On Error GoTo errLabel
         'avifil32.dll
         Dim i As Int32
 
@@ -791,6 +792,7 @@ ERRO_BTN:
         Next i
 
         ComboBox1.SelectedIndex = 0
+errLabel:
     End Sub
 
     Private Sub carregarFrame()
