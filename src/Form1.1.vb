@@ -238,6 +238,8 @@ Partial Public Class Form1
         Else
             DelegateRelatorio("A multiplexar vídeo e audio, aguarde...", True)
         End If
+        ' CCE writes the .mpv that its job list names; the other encoders leave theirs in VideoFile.
+        If Encoder.SelectedIndex < 2 Then VideoFile = getVideo()
         processo.programa = """" & startupfolder & "dvdauthor\mplex"""
         processo.args = "-f 8 -o """ & WorkingPath & "multiplex.mpg"" """ & VideoFile & """ """ & Replace(AudioFile, """", "") & """"
         processo.hide = True
