@@ -31,9 +31,9 @@ Module Ferramentas
                 Case "mediainfo", "mei" : Return DvdTools.MediaInfo(args)
                 Case "mkvinfo" : Return DvdTools.MkvInfo(args)
                 Case "mkvextract" : Return DvdTools.MkvExtract(args)
-                Case "imgburn", "regsvr32", "regedit"
-                    ' A burner and two parts of Windows: nothing to do here.
-                    Console.WriteLine(nome & " (stand-in): nothing burned or registered on this system")
+                Case "imgburn", "dvddecrypter", "regsvr32", "regedit"
+                    ' A burner, a DVD reader and two parts of Windows: nothing to do here.
+                    Console.WriteLine(nome & " (stand-in): nothing burned, read or registered on this system")
                     Return 0
             End Select
             Console.Error.WriteLine(nome & ": no stand-in of that name")
