@@ -53,7 +53,11 @@ Public Class JTemplates
                 End If
                 ' The picture is stored as a JPEG copy at this fixed path, and pathImagem points
                 ' to the copy, not the chosen file.
-                CapsImagem.Image.Save("c:\imagem.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                ' Written through a file stream, so that the path is the program's own (Mono's GDI+
+                ' takes "c:\imagem.jpg" as a file name).
+                Using jpg As New IO.FileStream("c:\imagem.jpg", IO.FileMode.Create)
+                    CapsImagem.Image.Save(jpg, System.Drawing.Imaging.ImageFormat.Jpeg)
+                End Using
                 jobsM.pathImagem = "c:\imagem.jpg"
             End If
         End With
@@ -118,8 +122,10 @@ Public Class JTemplates
         On Error GoTo erro
         frm.jobsMenuDefs = jobsM
 erro:
+        ' Closed like Cancelar: Mono leaves the main window disabled when a modal dialog is
+        ' disposed while it is shown.
         Me.Hide()
-        Me.Dispose()
+        Close()
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
