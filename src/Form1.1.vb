@@ -237,6 +237,8 @@ Partial Public Class Form1
         Else
             DelegateRelatorio("A multiplexar vídeo e audio, aguarde...", True)
         End If
+        ' CCE writes the video.mpv its job list names; only simulacao sets VideoFile for it.
+        If Encoder.SelectedIndex < 2 Then VideoFile = WorkingPath & "video.mpv"
         processo.programa = """" & startupfolder & "dvdauthor\mplex"""
         processo.args = "-f 8 -o """ & WorkingPath & "multiplex.mpg"" """ & VideoFile & """ """ & Replace(AudioFile, """", "") & """"
         processo.hide = True

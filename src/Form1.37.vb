@@ -92,8 +92,9 @@ Partial Public Class Form1
         If Not IsNothing(myProcess) Then
             ' All three conditions are needed: the process is still alive, it is one of the
             ' encoders, and it does not answer window messages. A busy but responsive encoder is
-            ' never killed.
-            If Not myProcess.HasExited And erroCCE And Not myProcess.Responding Then
+            ' never killed. A process without a window answers, as Windows reports it (Mono's
+            ' Responding is always False).
+            If Not myProcess.HasExited And erroCCE And Not myProcess.Responding And myProcess.MainWindowHandle <> IntPtr.Zero Then
                 myProcess.Kill()
                 myProcess.Dispose()
             End If
