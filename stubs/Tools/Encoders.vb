@@ -40,8 +40,8 @@ Module Encoders
     End Function
 
     ' -ecl list.ecl -batch: the encoder control list names the script (.avs) and the video output (.mpv,
-    ' .m2v); its bitrates are in MPEG units of 400 bit/s.
-    Function Cce(ByVal args() As String) As Integer
+    ' .m2v); its bitrates are in kbit/s (SP1) or in MPEG units of 400 bit/s (SP2, unidade 0.4).
+    Function Cce(ByVal args() As String, ByVal unidade As Double) As Integer
         Dim fonte As String = "", saida As String = "", kbps As Double = 0, maximo As Double = 0, asp As String = "4:3"
         For Each linha As String In File.ReadAllLines(Caminho(Opcao(args, "-ecl")), Text.Encoding.GetEncoding("iso-8859-1"))
             Dim p As Integer = linha.IndexOf("="c)
@@ -50,9 +50,9 @@ Module Encoders
             If Regex.IsMatch(valor, "\.avs$", RegexOptions.IgnoreCase) OrElse (fonte = "" AndAlso Regex.IsMatch(valor, "\.avi$", RegexOptions.IgnoreCase) AndAlso File.Exists(Caminho(valor))) Then fonte = valor
             If Regex.IsMatch(valor, "\.(mpv|m2v)$", RegexOptions.IgnoreCase) Then saida = valor
             If chave.Contains("bitrate") AndAlso chave.Contains("max") Then
-                maximo = Num(valor) * 0.4
+                maximo = Num(valor) * unidade
             ElseIf chave.Contains("bitrate") AndAlso Not chave.Contains("min") AndAlso kbps = 0 Then
-                kbps = Num(valor) * 0.4
+                kbps = Num(valor) * unidade
             End If
             If chave.Contains("aspect") Then asp = Aspecto(valor)
         Next
