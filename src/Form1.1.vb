@@ -54,6 +54,7 @@ Partial Public Class Form1
 
         criticalError = False
         erroLegendas = False
+        nomeAC3 = ""
         Multiplex = fazerMultiplex.Checked
         pastaDVD = DVDAuthoring.Checked
         ImagemISO = fazerISO.Checked And fazerISO.Enabled
@@ -157,7 +158,7 @@ Partial Public Class Form1
             End If
             actualizarProgresso()
             If erroDVD Then
-                DVDMuxman(VideoFile, Replace(AudioFile, """", ""))
+                DVDMuxman(VideoFile, Replace(nomeAC3, """", ""))
                 Exit Sub
             End If
             makeVSOISO()
@@ -239,8 +240,10 @@ Partial Public Class Form1
         End If
         ' CCE writes the video.mpv its job list names; only simulacao sets VideoFile for it.
         If Encoder.SelectedIndex < 2 Then VideoFile = WorkingPath & "video.mpv"
+        ' An AC3 or DTS track kept from the source is in nomeAC3 (demuxAudioAC3), the others in AudioFile.
+        If nomeAC3 = "" Then nomeAC3 = AudioFile
         processo.programa = """" & startupfolder & "dvdauthor\mplex"""
-        processo.args = "-f 8 -o """ & WorkingPath & "multiplex.mpg"" """ & VideoFile & """ """ & Replace(AudioFile, """", "") & """"
+        processo.args = "-f 8 -o """ & WorkingPath & "multiplex.mpg"" """ & VideoFile & """ """ & Replace(nomeAC3, """", "") & """"
         processo.hide = True
         Call startProcess(processo, False)
 
