@@ -125,7 +125,11 @@ Partial Public Class Form1
                 If Encoder.SelectedIndex < 5 Then threadAudio()
                 actualizarProgresso()
             End If
-            If (regiaoOutput.SelectedIndex = 1 Or (InStr(AviInfo.frameRate.ToString, "25") = 0 And sourceDTS)) And Not otherThanAVI Then actualizarProgresso()
+            If (regiaoOutput.SelectedIndex = 1 Or (InStr(AviInfo.frameRate.ToString, "25") = 0 And sourceDTS)) And Not otherThanAVI Then
+                ' A DTS track kept as it is (demuxAudioAC3) is brought to the output's speed as AC3.
+                If sourceDTS And nomeAC3 <> "" Then converterAC3(nomeAC3)
+                actualizarProgresso()
+            End If
 
             ' ConvertXtoDVD writes its own DVD folder.
             If Encoder.SelectedIndex = 5 Then
