@@ -42,6 +42,8 @@ Public Class TaskBarNotifier
 
     ' Times in milliseconds: to appear, to stay, to disappear.
     Public Overloads Sub Show(ByVal title As String, ByVal text As String, ByVal timeToShow As Integer, ByVal timeToStay As Integer, ByVal timeToHide As Integer)
+        ' Callers on another thread (the conversion's) are served on the window's own, as the real one shows itself through Windows.
+        If InvokeRequired Then Invoke(New MethodInvoker(Sub() Show(title, text, timeToShow, timeToStay, timeToHide))) : Return
         titulo.Text = title
         texto.Text = text
         tempoMostrar = timeToShow
