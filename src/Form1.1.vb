@@ -55,6 +55,7 @@ Partial Public Class Form1
 
         criticalError = False
         erroLegendas = False
+        nomeAC3 = ""
         Multiplex = fazerMultiplex.Checked
         pastaDVD = DVDAuthoring.Checked
         ImagemISO = fazerISO.Checked And fazerISO.Enabled
@@ -125,7 +126,11 @@ Partial Public Class Form1
                 If Encoder.SelectedIndex < 5 Then threadAudio()
                 actualizarProgresso()
             End If
-            If (regiaoOutput.SelectedIndex = 1 Or (InStr(AviInfo.frameRate.ToString, "25") = 0 And sourceDTS)) And Not otherThanAVI Then actualizarProgresso()
+            If (regiaoOutput.SelectedIndex = 1 Or (InStr(AviInfo.frameRate.ToString, "25") = 0 And sourceDTS)) And Not otherThanAVI Then
+                ' A DTS track kept as it is (demuxAudioAC3) is brought to the output's speed as AC3.
+                If sourceDTS And nomeAC3 <> "" Then converterAC3(nomeAC3)
+                actualizarProgresso()
+            End If
 
             ' ConvertXtoDVD writes its own DVD folder.
             If Encoder.SelectedIndex = 5 Then
@@ -158,7 +163,7 @@ Partial Public Class Form1
             End If
             actualizarProgresso()
             If erroDVD Then
-                DVDMuxman(VideoFile, Replace(AudioFile, """", ""))
+                DVDMuxman(VideoFile, Replace(nomeAC3, """", ""))
                 Exit Sub
             End If
             makeVSOISO()
@@ -238,10 +243,12 @@ Partial Public Class Form1
         Else
             DelegateRelatorio("A multiplexar vídeo e audio, aguarde...", True)
         End If
-        ' CCE writes the .mpv that its job list names; the other encoders leave theirs in VideoFile.
-        If Encoder.SelectedIndex < 2 Then VideoFile = getVideo()
+        ' CCE writes the video.mpv its job list names; only simulacao sets VideoFile for it.
+        If Encoder.SelectedIndex < 2 Then VideoFile = WorkingPath & "video.mpv"
+        ' An AC3 or DTS track kept from the source is in nomeAC3 (demuxAudioAC3), the others in AudioFile.
+        If nomeAC3 = "" Then nomeAC3 = AudioFile
         processo.programa = """" & startupfolder & "dvdauthor\mplex"""
-        processo.args = "-f 8 -o """ & WorkingPath & "multiplex.mpg"" """ & VideoFile & """ """ & Replace(AudioFile, """", "") & """"
+        processo.args = "-f 8 -o """ & WorkingPath & "multiplex.mpg"" """ & VideoFile & """ """ & Replace(nomeAC3, """", "") & """"
         processo.hide = True
         Call startProcess(processo, False)
 
