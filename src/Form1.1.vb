@@ -70,6 +70,7 @@ Partial Public Class Form1
 
         If otherThanAVI And VideoGen.tipo = "MPEG2" Then
             ' Already MPEG-2: ffmpeg keeps the picture, the audio is demuxed beside it.
+            getAviInfo()
             Thread2 = New Threading.Thread(AddressOf threadFFMPEG)
             Thread2.Start()
             threadAudio()
@@ -133,7 +134,7 @@ Partial Public Class Form1
             End If
         End If
 
-        If Multiplex And Encoder.SelectedIndex <> 6 Then
+        If Multiplex And (Encoder.SelectedIndex <> 6 Or VideoGen.tipo = "MPEG2") Then
             fazerMultiplexagem()
             actualizarProgresso()
         End If
