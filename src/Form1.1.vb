@@ -32,10 +32,11 @@ Partial Public Class Form1
 
         EnableTimer(False)
         notificar()
+        ' The pop-up is a window: it is shown by the form's own thread.
         If language = "english" Then
-            showPopup("Conversion finished (" & errosJOBS & " errors)", True)
+            Me.Invoke(New Relatorio_delegate(AddressOf showPopup), New Object() {"Conversion finished (" & errosJOBS & " errors)", True})
         Else
-            showPopup("Conversão terminada (" & errosJOBS & " erros)", True)
+            Me.Invoke(New Relatorio_delegate(AddressOf showPopup), New Object() {"Conversão terminada (" & errosJOBS & " erros)", True})
         End If
         Me.Invoke(New MethodInvoker(AddressOf desproteger))
         limparMemoriaFinal()
