@@ -25,10 +25,12 @@ Partial Public Class Form1
                 If EclCCE.Checked Then prepareEclCCE()
                 If j = 0 Then CalcularTarefas()
                 converterFilme(j)
+                If cancelado() Then Exit Sub
                 limparMemoriaJobs()
             Next
             If JuntarJobs.Checked Then autorJobs()
         End If
+        If cancelado() Then Exit Sub
 
         EnableTimer(False)
         notificar()
@@ -91,12 +93,14 @@ Partial Public Class Form1
             If usarVDUB.Checked And Not otherThanAVI Then tratarVBR()
             getAviInfo()
 
+            If cancelado() Then Exit Sub
             If pass1.Checked And Encoder.SelectedIndex < 2 And roba.Checked Then
                 simulacao()
                 actualizarProgresso()
                 If otherThanAVI Then actualizarProgresso()
             End If
 
+            If cancelado() Then Exit Sub
             If ListBox1.Items.Count > 1 And Not otherThanAVI And Not badResolution Then
                 AVISpeedJoin()
                 If Not IO.File.Exists(WorkingPath & "avi_muxed.avi") Then SlowJoin()
@@ -111,6 +115,7 @@ Partial Public Class Form1
                 actualizarProgresso()
             End If
 
+            If cancelado() Then Exit Sub
             If dualcore.Checked And Encoder.SelectedIndex < 5 Then
                 Thread2 = New Threading.Thread(AddressOf threadVideo)
                 Thread3 = New Threading.Thread(AddressOf threadAudio)
@@ -122,6 +127,7 @@ Partial Public Class Form1
             Else
                 threadVideo()
                 actualizarProgresso()
+                If cancelado() Then Exit Sub
                 ' ConvertXtoDVD and FFMPEG take the audio from the script themselves.
                 If Encoder.SelectedIndex < 5 Then threadAudio()
                 actualizarProgresso()
@@ -135,11 +141,13 @@ Partial Public Class Form1
             End If
         End If
 
+        If cancelado() Then Exit Sub
         If Multiplex And (Encoder.SelectedIndex <> 6 Or VideoGen.tipo = "MPEG2") Then
             fazerMultiplexagem()
             actualizarProgresso()
         End If
 
+        If cancelado() Then Exit Sub
         mpeg = WorkingPath & "multiplex.mpg"
         If ListBox2.Items.Count > 0 And Not criticalError And Not colarLegendas Then
             mpeg = muxLegendas(IIf(juntar, "Muxed_File_subbed_" & jobInx & ".mpg", "Muxed_File_subbed.mpg"))
@@ -151,6 +159,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
+        If cancelado() Then Exit Sub
         If pastaDVD And Multiplex Then
             If RadioButton4.Checked Then
                 autorDVD(Replace(Replace(DVDFullMenus.Text, "#MENU_MAIN#", pathMenuMain), "#MENU_CAPS#", pathMenuCaps), mpeg)
@@ -158,6 +167,7 @@ Partial Public Class Form1
                 autorDVD(DVDChapters.Text, mpeg)
             End If
             actualizarProgresso()
+            If cancelado() Then Exit Sub
             If erroDVD Then
                 DVDMuxman(VideoFile, Replace(AudioFile, """", ""))
                 Exit Sub
@@ -166,6 +176,15 @@ Partial Public Class Form1
             If ImagemISO Then actualizarProgresso()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Cancelar (Button6_Click) aborts Thread1. Mono, unlike .NET, ends that abort in the first handler
+    ''' it meets below an On Error, and the thread goes on; the abort stays asked for, and the steps
+    ''' stop on it here.
+    ''' </summary>
+    Private Function cancelado() As Boolean
+        Return (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0
+    End Function
 
     ''' <summary>
     ''' The joined jobs on one DVD: one title per job (DVDMultiJobs), or with the titles menu that
