@@ -6,7 +6,8 @@ Public Class ConversaoOpcoesTests
 
     Private Const AVI As String = "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2"
 
-    ' The options an earlier test may have left in prefs.tpl, set as a new user finds them.
+    ' Form1 with the options an earlier test may have left in prefs.tpl set back: QuENC, chapters every
+    ' N minutes, one thread, an ISO, no burn.
     Private Function Abrir() As AVI2ISO.Form1
         Dim f As AVI2ISO.Form1 = NovoForm1()
         f.Encoder.SelectedIndex = 2
@@ -252,7 +253,7 @@ Public Class ConversaoOpcoesTests
         IO.File.WriteAllText(IO.Path.Combine(trabalho, "antigo.mpg"), "")
         Dim f As AVI2ISO.Form1 = Abrir()
         Try
-            f.AdicionarFilme(Video("filme.avi", AVI, 3))
+            f.AdicionarFilme(Video("filme.avi", AVI, 20))
             Processar(300)
             f.TextBox1.Text = trabalho
             f.Button5.PerformClick()
