@@ -25,10 +25,12 @@ Partial Public Class Form1
                 If EclCCE.Checked Then prepareEclCCE()
                 If j = 0 Then CalcularTarefas()
                 converterFilme(j)
+                If cancelado() Then Exit Sub
                 limparMemoriaJobs()
             Next
             If JuntarJobs.Checked Then autorJobs()
         End If
+        If cancelado() Then Exit Sub
 
         EnableTimer(False)
         notificar()
@@ -72,6 +74,7 @@ Partial Public Class Form1
 
         If otherThanAVI And VideoGen.tipo = "MPEG2" Then
             ' Already MPEG-2: ffmpeg keeps the picture, the audio is demuxed beside it.
+            getAviInfo()
             Thread2 = New Threading.Thread(AddressOf threadFFMPEG)
             Thread2.Start()
             threadAudio()
@@ -91,12 +94,14 @@ Partial Public Class Form1
             If usarVDUB.Checked And Not otherThanAVI Then tratarVBR()
             getAviInfo()
 
+            If cancelado() Then Exit Sub
             If pass1.Checked And Encoder.SelectedIndex < 2 And roba.Checked Then
                 simulacao()
                 actualizarProgresso()
                 If otherThanAVI Then actualizarProgresso()
             End If
 
+            If cancelado() Then Exit Sub
             If ListBox1.Items.Count > 1 And Not otherThanAVI And Not badResolution Then
                 AVISpeedJoin()
                 If Not IO.File.Exists(WorkingPath & "avi_muxed.avi") Then SlowJoin()
@@ -111,6 +116,7 @@ Partial Public Class Form1
                 actualizarProgresso()
             End If
 
+            If cancelado() Then Exit Sub
             If dualcore.Checked And Encoder.SelectedIndex < 5 Then
                 Thread2 = New Threading.Thread(AddressOf threadVideo)
                 Thread3 = New Threading.Thread(AddressOf threadAudio)
@@ -122,6 +128,7 @@ Partial Public Class Form1
             Else
                 threadVideo()
                 actualizarProgresso()
+                If cancelado() Then Exit Sub
                 ' ConvertXtoDVD and FFMPEG take the audio from the script themselves.
                 If Encoder.SelectedIndex < 5 Then threadAudio()
                 actualizarProgresso()
@@ -139,11 +146,13 @@ Partial Public Class Form1
             End If
         End If
 
-        If Multiplex And Encoder.SelectedIndex <> 6 Then
+        If cancelado() Then Exit Sub
+        If Multiplex And (Encoder.SelectedIndex <> 6 Or VideoGen.tipo = "MPEG2") Then
             fazerMultiplexagem()
             actualizarProgresso()
         End If
 
+        If cancelado() Then Exit Sub
         mpeg = WorkingPath & "multiplex.mpg"
         If ListBox2.Items.Count > 0 And Not criticalError And Not colarLegendas Then
             mpeg = muxLegendas(IIf(juntar, "Muxed_File_subbed_" & jobInx & ".mpg", "Muxed_File_subbed.mpg"))
@@ -155,6 +164,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
+        If cancelado() Then Exit Sub
         If pastaDVD And Multiplex Then
             If RadioButton4.Checked Then
                 autorDVD(Replace(Replace(DVDFullMenus.Text, "#MENU_MAIN#", pathMenuMain), "#MENU_CAPS#", pathMenuCaps), mpeg)
@@ -162,6 +172,7 @@ Partial Public Class Form1
                 autorDVD(DVDChapters.Text, mpeg)
             End If
             actualizarProgresso()
+            If cancelado() Then Exit Sub
             If erroDVD Then
                 DVDMuxman(VideoFile, Replace(nomeAC3, """", ""))
                 Exit Sub
@@ -170,6 +181,15 @@ Partial Public Class Form1
             If ImagemISO Then actualizarProgresso()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Cancelar (Button6_Click) aborts Thread1. Mono, unlike .NET, ends that abort in the first handler
+    ''' it meets below an On Error, and the thread goes on; the abort stays asked for, and the steps
+    ''' stop on it here.
+    ''' </summary>
+    Private Function cancelado() As Boolean
+        Return (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0
+    End Function
 
     ''' <summary>
     ''' The joined jobs on one DVD: one title per job (DVDMultiJobs), or with the titles menu that
