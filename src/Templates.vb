@@ -547,7 +547,7 @@ ErrorMenu:
             Exit Sub
         End If
 
-        CapsImagem.Image.Save(PastaMenu & "imagem.jpg", ImageFormat.Jpeg)
+        CapsImagem.Image.Save(IO.Path.GetFullPath(PastaMenu & "imagem.jpg"), ImageFormat.Jpeg)
         ImagemCaps = GetDosPath(PastaMenu & "imagem.jpg")
         If ImagemCaps = "" Then
             ImagemCaps = PastaMenu & "imagem.jpg"
@@ -601,7 +601,7 @@ ERRO_FS:
             FolderINI = FolderINI & "\"
         End If
 
-        CapsImagem.Image = Image.FromFile(FolderINI & "\bins\menu.jpg")
+        CapsImagem.Image = Image.FromFile(IO.Path.GetFullPath(FolderINI & "\bins\menu.jpg"))
 
         ImagemCaps = """" & FolderINI & "\bins\menu.jpg" & """"
         AudioCaps = ""
@@ -658,6 +658,8 @@ ERRO_FS:
     End Sub
 
     Private Function GetDosPath(ByVal LongPath As String) As String
+        ' Where kernel32 cannot run, the long path is kept, as the other forms' GetDosPath keep it.
+        On Error GoTo semKernel
         Dim ShortPath As String
         Dim X As Integer
         Dim lG As Long
@@ -666,6 +668,9 @@ ERRO_FS:
         X = GetShortPathName(LongPath, ShortPath, lG)
         X = GetShortPathName(LongPath, ShortPath, lG) ' This is not a repeated line, required by Win95?
         GetDosPath = Strings.Left(ShortPath, X)
+        Exit Function
+semKernel:
+        GetDosPath = LongPath
     End Function
 
 
@@ -765,6 +770,8 @@ ERRO_BTN:
         Dim i As Int32
 
         TextBox3.Text = "0"
+        ' Where avifil32 cannot run, the frame count is read from the AVI header (AviInfo).
+        On Error GoTo semAvifil
 
         res = AVIFileOpen(pAVIFile, szFile, OF_SHARE_DENY_WRITE, 0&)
         If res <> AVIERR_OK Then
@@ -786,12 +793,18 @@ ERRO_BTN:
             Exit Sub
         End If
 
+carregar:
+        On Error GoTo 0
         ComboBox1.Items.Clear()
         For i = 1 To numFrames
             ComboBox1.Items.Add(i)
         Next i
 
         ComboBox1.SelectedIndex = 0
+        Exit Sub
+semAvifil:
+        numFrames = CInt(AviInfo.getFrames(szFile))
+        Resume carregar
     End Sub
 
     Private Sub carregarFrame()
@@ -824,7 +837,7 @@ errLabel:
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         On Error Resume Next
-        CapsImagem.Image = Image.FromFile(FolderINI & "\bins\menu.jpg")
+        CapsImagem.Image = Image.FromFile(IO.Path.GetFullPath(FolderINI & "\bins\menu.jpg"))
         ImagemCaps = """" & FolderINI & "\bins\menu.jpg" & """"
     End Sub
 End Class
