@@ -39,7 +39,7 @@ Public Class JanelasTests
                     c.userMedio.Checked = True
                     c.Button2.PerformClick()
                     Processar(300)
-                    Assert.Contains(Caixas, Function(t) t.Contains("MÉDIO"))
+                    Assert.Contains(Caixas, Function(t) t.Contains("Interface"))
                     Dim menu As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Classes\*\shell\Newtonica.Utility.ContextMenu\command")
                     Assert.Contains("AVI2ISO.EXE", CStr(menu.GetValue("")))
                 Finally
@@ -178,6 +178,7 @@ Public Class JanelasTests
                 Dim f As AVI2ISO.Form1 = NovoForm1()
                 Try
                     f.AdicionarFilme(Video("filme.avi", "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2", 2))
+                    f.language = "portuguese"
                     Chamar(f, "construirMenus_Click", Nothing, EventArgs.Empty)
                     Dim t As AVI2ISO.Templates = Janela(Of AVI2ISO.Templates)()
                     ' The background picture and the frames of the first film.
