@@ -94,3 +94,16 @@ Module Ajuda
     End Function
 
 End Module
+
+''' <summary>Each test starts as a new user of the program: no preferences file, no settings.</summary>
+Public MustInherit Class Teste
+    Protected Sub New()
+        ' An earlier test's windows finish closing first (Form1 writes its preferences as it closes).
+        For Each janela As Form In Application.OpenForms.Cast(Of Form).ToList()
+            janela.Close()
+        Next
+        Processar(300)
+        IO.File.Delete(IO.Path.Combine(Pasta, "prefs.tpl"))
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Freeware\AVI2ISO209", False)
+    End Sub
+End Class

@@ -1,5 +1,6 @@
 ''' <summary>The start: Form1 made and loaded as ModMain starts it.</summary>
 Public Class ArranqueTests
+    Inherits Teste
 
     <Fact>
     Public Sub Form1AbreComOsSeusSeparadoresEControlos()

@@ -1,5 +1,6 @@
 ''' <summary>Iniciar in the advanced interface: the CCE branch, the audio branches threadAudio picks, the script editor.</summary>
 Public Class ConversaoEncodersTests
+    Inherits Teste
 
     Private relatorio As String
 
@@ -22,6 +23,7 @@ Public Class ConversaoEncodersTests
             f.StereoUpmix.Checked = False
             f.showScript.Checked = False
             f.audioExterno.Text = ""
+            f.fazerISO.Checked = True
             If ajustar IsNot Nothing Then ajustar(f)
             f.Button5.PerformClick()
             Assert.True(Esperar(Function() f.Thread1 IsNot Nothing AndAlso Not f.Thread1.IsAlive, 120))

@@ -3,6 +3,7 @@
 ''' authoring and its recovery, burn, cancel, and the refusal of a start with no video.
 ''' </summary>
 Public Class ConversaoOpcoesTests
+    Inherits Teste
 
     Private Const AVI As String = "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2"
 

@@ -1,5 +1,6 @@
 ''' <summary>Iniciar: the conversion from the film in the list to the DVD and its image.</summary>
 Public Class ConversaoTests
+    Inherits Teste
 
     <Fact>
     Public Sub UmAviPassaAIsoPeloEncoderPorOmissao()

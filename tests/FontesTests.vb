@@ -1,5 +1,6 @@
 ''' <summary>Adicionar/Remover: the films and subtitles that go into the DVD, with their media info.</summary>
 Public Class FontesTests
+    Inherits Teste
 
     Private Const Avi As String = "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2"
     Private Const Mkv As String = "-c:v libx264 -c:a ac3 -ar 48000 -ac 2"

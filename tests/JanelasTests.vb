@@ -2,6 +2,7 @@ Imports Microsoft.Win32
 
 ''' <summary>The other windows and options, reached from the main window, and what they hand back to it.</summary>
 Public Class JanelasTests
+    Inherits Teste
 
     Private Const Chave As String = "Software\Freeware\AVI2ISO209"
 

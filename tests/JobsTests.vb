@@ -2,6 +2,7 @@ Imports Microsoft.Win32
 
 ''' <summary>The job queue of the advanced interface: add, delete, change, load, join and convert.</summary>
 Public Class JobsTests
+    Inherits Teste
 
     ''' <summary>Form1 in the advanced interface (TipoUser 2), converting with QuEnc.</summary>
     Private Function Avancado() As AVI2ISO.Form1

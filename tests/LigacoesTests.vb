@@ -2,6 +2,7 @@ Imports System.Reflection
 
 ''' <summary>The main window's controls reach their handlers.</summary>
 Public Class LigacoesTests
+    Inherits Teste
 
     <Fact>
     Public Sub EscolherOEncoderMostraAsSuasOpcoesEAAjudaApareceAoPassar()

@@ -1,5 +1,6 @@
 ''' <summary>The templates the jobs fill are accepted by the programs they are written for.</summary>
 Public Class ModelosTests
+    Inherits Teste
 
     <Fact>
     Public Sub DVDAuthorXMLPreenchidoComoORecuperaAuthorEAceitePeloDvdauthor()
