@@ -84,13 +84,19 @@ Module Ajuda
         Return ficheiro
     End Function
 
+    ''' <summary>What a program prints on its standard output.</summary>
+    Public Function Correr(ByVal programa As String, ByVal argumentos As String) As String
+        Dim info As New ProcessStartInfo(programa, argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Process.Start(info)
+            Dim saida As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return saida
+        End Using
+    End Function
+
     ''' <summary>The file list of an ISO image (isoinfo).</summary>
     Public Function ListaIso(ByVal iso As String) As String
-        Dim info As New ProcessStartInfo("isoinfo", "-l -i """ & iso & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Dim p As Process = Process.Start(info)
-        Dim saida As String = p.StandardOutput.ReadToEnd()
-        p.WaitForExit()
-        Return saida
+        Return Correr("isoinfo", "-l -i """ & iso & """")
     End Function
 
 End Module

@@ -28,20 +28,11 @@ Public Class ConversaoEncodersTests
             f.Button5.PerformClick()
             Assert.True(Esperar(Function() f.Thread1 IsNot Nothing AndAlso Not f.Thread1.IsAlive, 120))
             relatorio = String.Join(vbLf, f.statusLista.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
-            Assert.True(Correr("isoinfo", "-l -i """ & IO.Path.Combine(trabalho, "DVDImage.iso") & """").Contains("VTS_01_1.VOB"), relatorio)
+            Assert.True(ListaIso(IO.Path.Combine(trabalho, "DVDImage.iso")).Contains("VTS_01_1.VOB"), relatorio)
         Finally
             f.Close()
         End Try
         Return trabalho
-    End Function
-
-    Private Function Correr(ByVal programa As String, ByVal argumentos As String) As String
-        Dim info As New ProcessStartInfo(programa, argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Process = Process.Start(info)
-            Dim saida As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return saida
-        End Using
     End Function
 
     ' One value of the first stream of that kind ("a", "v") of a file, as ffprobe gives it.

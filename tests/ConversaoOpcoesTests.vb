@@ -48,13 +48,7 @@ Public Class ConversaoOpcoesTests
 
     ' ffprobe's answer for one file.
     Private Function Sonda(ByVal ficheiro As String, ByVal pedido As String) As String
-        Dim info As New ProcessStartInfo("ffprobe", "-v error " & pedido & " -of default=nw=1 """ & ficheiro & """")
-        info.UseShellExecute = False
-        info.RedirectStandardOutput = True
-        Dim p As Process = Process.Start(info)
-        Dim saida As String = p.StandardOutput.ReadToEnd()
-        p.WaitForExit()
-        Return saida
+        Return Correr("ffprobe", "-v error " & pedido & " -of default=nw=1 """ & ficheiro & """")
     End Function
 
     <Fact>
