@@ -379,6 +379,7 @@ Partial Public Class Form1
 
         Else
             a = b
+            On Error Resume Next
             ' The confirmed text is appended to the query as typed. Process.Start with a URL hands
             ' it to the shell, which opens the default browser.
             Process.Start("http://www.imdb.com/find?s=all&q=" & a)

@@ -389,6 +389,7 @@ Partial Public Class Form1
             m = celp
             ' Spaces become +, the form-encoded space in a query string.
             m = Replace(m, " ", "+")
+            On Error Resume Next
             ' Given a URL, Process.Start hands it to the shell, which opens the default browser.
             Process.Start("http://www.vcdquality.com/index.php?genre=1&" & "searchstring=" & m)
         End If
