@@ -6,22 +6,6 @@ Public Class JanelasTests
 
     Private Const Chave As String = "Software\Freeware\AVI2ISO209"
 
-    ''' <summary>Runs the test with the program's settings as they are, and puts them back after.</summary>
-    Private Sub ComDefinicoes(ByVal teste As Action)
-        Dim k As RegistryKey = Registry.CurrentUser.CreateSubKey(Chave)
-        Dim antes As Dictionary(Of String, Object) = k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n))
-        Try
-            teste()
-        Finally
-            For Each n As String In k.GetValueNames()
-                If Not antes.ContainsKey(n) Then k.DeleteValue(n)
-            Next
-            For Each v In antes
-                k.SetValue(v.Key, v.Value)
-            Next
-        End Try
-    End Sub
-
     Private Function Janela(Of T As Form)() As T
         Esperar(Function() Application.OpenForms.OfType(Of T).Any(), 10)
         Return Application.OpenForms.OfType(Of T).First()
@@ -29,104 +13,95 @@ Public Class JanelasTests
 
     <Fact>
     Public Sub ConfigGravaOsCaminhosEONivelQueOArranqueSeguinteLe()
-        ComDefinicoes(
-            Sub()
-                Dim f As AVI2ISO.Form1 = NovoForm1()
-                Try
-                    f.ToolStripButton4.PerformClick()
-                    Dim c As AVI2ISO.Config = Janela(Of AVI2ISO.Config)()
-                    c.pathCCE1.Text = Pasta & "/CCE/cctspt.exe"
-                    c.pathCCE2.Text = Pasta & "/CCE/ccew.exe"
-                    c.userMedio.Checked = True
-                    c.Button2.PerformClick()
-                    Processar(300)
-                    Assert.Contains(Caixas, Function(t) t.Contains("Interface"))
-                    Dim menu As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Classes\*\shell\Newtonica.Utility.ContextMenu\command")
-                    Assert.Contains("AVI2ISO.EXE", CStr(menu.GetValue("")))
-                Finally
-                    f.Close()
-                End Try
+        Dim f As AVI2ISO.Form1 = NovoForm1()
+        Try
+            f.ToolStripButton4.PerformClick()
+            Dim c As AVI2ISO.Config = Janela(Of AVI2ISO.Config)()
+            c.pathCCE1.Text = Pasta & "/CCE/cctspt.exe"
+            c.pathCCE2.Text = Pasta & "/CCE/ccew.exe"
+            c.userMedio.Checked = True
+            c.Button2.PerformClick()
+            Processar(300)
+            Assert.Contains(Caixas, Function(t) t.Contains("Interface"))
+            Dim menu As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Classes\*\shell\Newtonica.Utility.ContextMenu\command")
+            Assert.Contains("AVI2ISO.EXE", CStr(menu.GetValue("")))
+        Finally
+            f.Close()
+        End Try
 
-                ' The next start: lerDefs reads the paths, the medium level keeps the menus tab only.
-                f = NovoForm1()
-                Try
-                    Assert.Equal(Pasta & "/CCE/ccew.exe", f.pathDefs.CCE2_exec)
-                    Assert.Equal(1, f.tipoUser)
-                    Assert.Equal(1, f.Encoder.SelectedIndex)
-                    Assert.Contains(f.TabMenus, f.TabProgramMain.TabPages.Cast(Of TabPage))
-                    Assert.DoesNotContain(f.TabAuthoring, f.TabProgramMain.TabPages.Cast(Of TabPage))
-                    f.ToolStripButton4.PerformClick()
-                    Dim c As AVI2ISO.Config = Janela(Of AVI2ISO.Config)()
-                    Assert.Equal(Pasta & "/CCE/cctspt.exe", c.pathCCE1.Text)
-                    Assert.True(c.userMedio.Checked)
-                    c.Close()
-                Finally
-                    f.Close()
-                End Try
-            End Sub)
+        ' The next start: lerDefs reads the paths, the medium level keeps the menus tab only.
+        f = NovoForm1()
+        Try
+            Assert.Equal(Pasta & "/CCE/ccew.exe", f.pathDefs.CCE2_exec)
+            Assert.Equal(1, f.tipoUser)
+            Assert.Equal(1, f.Encoder.SelectedIndex)
+            Assert.Contains(f.TabMenus, f.TabProgramMain.TabPages.Cast(Of TabPage))
+            Assert.DoesNotContain(f.TabAuthoring, f.TabProgramMain.TabPages.Cast(Of TabPage))
+            f.ToolStripButton4.PerformClick()
+            Dim c As AVI2ISO.Config = Janela(Of AVI2ISO.Config)()
+            Assert.Equal(Pasta & "/CCE/cctspt.exe", c.pathCCE1.Text)
+            Assert.True(c.userMedio.Checked)
+            c.Close()
+        Finally
+            f.Close()
+        End Try
     End Sub
 
     <Fact>
     Public Sub PreferenciasGravadasAoFecharVoltamNoArranqueEAoLimparOForm()
-        ComDefinicoes(
-            Sub()
-                Registry.CurrentUser.CreateSubKey(Chave).SetValue("TipoUser", 2)
-                Dim trabalho As String = PastaNova() & "\"
-                Dim f As AVI2ISO.Form1 = NovoForm1()
-                f.regiaoOutput.SelectedIndex = 1
-                f.remItalics.Checked = False
-                f.opcoesDVD.denoiser = True
-                f.TextBox1.Text = trabalho
-                f.Close()
+        Registry.CurrentUser.CreateSubKey(Chave).SetValue("TipoUser", 2)
+        Dim trabalho As String = PastaNova() & "\"
+        Dim f As AVI2ISO.Form1 = NovoForm1()
+        f.regiaoOutput.SelectedIndex = 1
+        f.remItalics.Checked = False
+        f.opcoesDVD.denoiser = True
+        f.TextBox1.Text = trabalho
+        f.Close()
 
-                f = NovoForm1()
-                Try
-                    Assert.Equal(1, f.regiaoOutput.SelectedIndex)
-                    Assert.False(f.remItalics.Checked)
-                    Assert.True(f.opcoesDVD.denoiser)
-                    Assert.Equal(trabalho, f.TextBox1.Text)
-                    ' Limpar Form: the film goes, the defaults come back, then the preferences as they stood.
-                    f.ListBox1.Items.Add("filme.avi")
-                    f.temporarios.Checked = True
-                    f.Button14.PerformClick()
-                    Assert.Equal(0, f.ListBox1.Items.Count)
-                    Assert.True(f.temporarios.Checked)
-                    Assert.Equal(1, f.regiaoOutput.SelectedIndex)
-                Finally
-                    f.regiaoOutput.SelectedIndex = 0
-                    f.remItalics.Checked = True
-                    f.temporarios.Checked = False
-                    f.opcoesDVD.denoiser = False
-                    f.Close()
-                End Try
-            End Sub)
+        f = NovoForm1()
+        Try
+            Assert.Equal(1, f.regiaoOutput.SelectedIndex)
+            Assert.False(f.remItalics.Checked)
+            Assert.True(f.opcoesDVD.denoiser)
+            Assert.Equal(trabalho, f.TextBox1.Text)
+            ' Limpar Form: the film goes, the defaults come back, then the preferences as they stood.
+            f.ListBox1.Items.Add("filme.avi")
+            f.temporarios.Checked = True
+            f.Button14.PerformClick()
+            Assert.Equal(0, f.ListBox1.Items.Count)
+            Assert.True(f.temporarios.Checked)
+            Assert.Equal(1, f.regiaoOutput.SelectedIndex)
+        Finally
+            f.regiaoOutput.SelectedIndex = 0
+            f.remItalics.Checked = True
+            f.temporarios.Checked = False
+            f.opcoesDVD.denoiser = False
+            f.Close()
+        End Try
     End Sub
 
     <Fact>
     Public Sub ImagemDevolveOFormatoEscolhidoEOPreviewEscreveOScript()
-        ComDefinicoes(
-            Sub()
-                Registry.CurrentUser.CreateSubKey(Chave).SetValue("TipoUser", 2)
-                Dim f As AVI2ISO.Form1 = NovoForm1()
-                Try
-                    f.AdicionarFilme(Video("filme.avi", "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2", 2, "25", "640x352"))
-                    f.TextBox1.Text = PastaNova() & "\"
-                    f.ToolStripButton1.PerformClick()
-                    Dim o As AVI2ISO.Options = Janela(Of AVI2ISO.Options)()
-                    o.anamorfico.Checked = True
-                    o.Button3.PerformClick()
-                    Assert.True(IO.File.Exists(f.TextBox1.Text & "preview.avs"))
-                    Assert.NotNull(Janela(Of AVI2ISO.Preview)())
-                    o.Button1.PerformClick()
-                    Assert.Equal(1, f.opcoesDVD.opcao)
-                    Assert.Equal(1, f.opcoesDVD.widescreen)
-                Finally
-                    For Each p As AVI2ISO.Preview In Application.OpenForms.OfType(Of AVI2ISO.Preview).ToList()
-                        p.Close()
-                    Next
-                    f.Close()
-                End Try
-            End Sub)
+        Registry.CurrentUser.CreateSubKey(Chave).SetValue("TipoUser", 2)
+        Dim f As AVI2ISO.Form1 = NovoForm1()
+        Try
+            f.AdicionarFilme(Video("filme.avi", "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2", 2, "25", "640x352"))
+            f.TextBox1.Text = PastaNova() & "\"
+            f.ToolStripButton1.PerformClick()
+            Dim o As AVI2ISO.Options = Janela(Of AVI2ISO.Options)()
+            o.anamorfico.Checked = True
+            o.Button3.PerformClick()
+            Assert.True(IO.File.Exists(f.TextBox1.Text & "preview.avs"))
+            Assert.NotNull(Janela(Of AVI2ISO.Preview)())
+            o.Button1.PerformClick()
+            Assert.Equal(1, f.opcoesDVD.opcao)
+            Assert.Equal(1, f.opcoesDVD.widescreen)
+        Finally
+            For Each p As AVI2ISO.Preview In Application.OpenForms.OfType(Of AVI2ISO.Preview).ToList()
+                p.Close()
+            Next
+            f.Close()
+        End Try
     End Sub
 
     <Fact>
@@ -173,36 +148,33 @@ Public Class JanelasTests
 
     <Fact>
     Public Sub PersonalizarMenusGeraOMenuComUmFrameDoFilmeEDevolveO()
-        ComDefinicoes(
-            Sub()
-                Registry.CurrentUser.CreateSubKey(Chave).SetValue("TipoUser", 2)
-                Dim f As AVI2ISO.Form1 = NovoForm1()
-                Try
-                    f.AdicionarFilme(Video("filme.avi", "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2", 2))
-                    f.language = "portuguese"
-                    Chamar(f, "construirMenus_Click", Nothing, EventArgs.Empty)
-                    Dim t As AVI2ISO.Templates = Janela(Of AVI2ISO.Templates)()
-                    ' The background picture and the frames of the first film.
-                    Assert.NotNull(t.CapsImagem.Image)
-                    Assert.Equal(CInt(AVI2ISO.AviInfo.getFrames(f.ListBox1.Items(0))), t.ComboBox1.Items.Count)
-                    t.Gerar.PerformClick()
-                    Processar(300)
-                    Assert.Contains("Nenhuma pasta de trabalho seleccionada", Caixas)
+        Registry.CurrentUser.CreateSubKey(Chave).SetValue("TipoUser", 2)
+        Dim f As AVI2ISO.Form1 = NovoForm1()
+        Try
+            f.AdicionarFilme(Video("filme.avi", "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2", 2))
+            f.language = "portuguese"
+            Chamar(f, "construirMenus_Click", Nothing, EventArgs.Empty)
+            Dim t As AVI2ISO.Templates = Janela(Of AVI2ISO.Templates)()
+            ' The background picture and the frames of the first film.
+            Assert.NotNull(t.CapsImagem.Image)
+            Assert.Equal(CInt(AVI2ISO.AviInfo.getFrames(f.ListBox1.Items(0))), t.ComboBox1.Items.Count)
+            t.Gerar.PerformClick()
+            Processar(300)
+            Assert.Contains("Nenhuma pasta de trabalho seleccionada", Caixas)
 
-                    Dim pasta As String = PastaNova()
-                    t.TextBox1.Text = pasta
-                    t.ComboBox1.SelectedIndex = 24
-                    t.Button1.PerformClick()
-                    t.Gerar.PerformClick()
-                    Assert.True(Esperar(Function() t.TextBox2.Text.Contains("MENU PRONTO") Or t.TextBox2.Text.Contains("ERRO"), 120), t.TextBox2.Text)
-                    Assert.Contains("MENU PRONTO", t.TextBox2.Text)
-                    t.Button6.PerformClick()
-                    Assert.Equal(IO.Path.Combine(pasta, "main_menu.mpg"), f.TextBox4.Text)
-                    Assert.Equal(f.TextBox4.Text, f.pathMenuMain)
-                Finally
-                    f.Close()
-                End Try
-            End Sub)
+            Dim pasta As String = PastaNova()
+            t.TextBox1.Text = pasta
+            t.ComboBox1.SelectedIndex = 24
+            t.Button1.PerformClick()
+            t.Gerar.PerformClick()
+            Assert.True(Esperar(Function() t.TextBox2.Text.Contains("MENU PRONTO") Or t.TextBox2.Text.Contains("ERRO"), 120), t.TextBox2.Text)
+            Assert.Contains("MENU PRONTO", t.TextBox2.Text)
+            t.Button6.PerformClick()
+            Assert.Equal(IO.Path.Combine(pasta, "main_menu.mpg"), f.TextBox4.Text)
+            Assert.Equal(f.TextBox4.Text, f.pathMenuMain)
+        Finally
+            f.Close()
+        End Try
     End Sub
 
     <Fact>
