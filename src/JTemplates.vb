@@ -6,7 +6,7 @@ Public Class JTemplates
     Private Sub JTemplates_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error Resume Next
         If jobsM.pathImagem IsNot Nothing Then
-            CapsImagem.Image = Image.FromFile(jobsM.pathImagem)
+            CapsImagem.Image = Image.FromFile(IO.Path.GetFullPath(jobsM.pathImagem))
         End If
         If jobsM.pathAudio IsNot Nothing Then
             If language = "english" Then

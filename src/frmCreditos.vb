@@ -16,10 +16,12 @@ Public Class frmCreditos
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
+        On Error Resume Next
         System.Diagnostics.Process.Start("http://www.discmaker.example")
     End Sub
 
     Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
+        On Error Resume Next
         System.Diagnostics.Process.Start("http://www.discmaker.example/forum")
     End Sub
 

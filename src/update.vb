@@ -26,6 +26,7 @@ Public Class update
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
+        On Error Resume Next
         System.Diagnostics.Process.Start("http://" & appName)
     End Sub
 

@@ -8,6 +8,7 @@ Public Class vbYouTube
         Dim id As String = Form1.getVideoID(endereco.Text)
         ' An address without "?v=" gives no id, and nothing is opened.
         If id = "" Then Exit Sub
+        On Error Resume Next
         System.Diagnostics.Process.Start("http://www.youtube.com/watch?v=" & id)
     End Sub
 
