@@ -90,10 +90,10 @@ Partial Public Class Form1
         Dim erroCCE As Boolean = (InStr(myProcess.StartInfo.FileName, "cctspt.exe") <> 0) Or (InStr(myProcess.StartInfo.FileName, "ccew.exe") <> 0)
 
         If Not IsNothing(myProcess) Then
-            ' All three conditions are needed: the process is still alive, it is one of the
-            ' encoders, and it does not answer window messages. A busy but responsive encoder is
-            ' never killed. A process without a window answers, as Windows reports it (Mono's
-            ' Responding is always False).
+            ' All four conditions are needed: the process is still alive, it is one of the
+            ' encoders, it does not answer window messages, and it has a window. A busy but
+            ' responsive encoder is never killed. A process without a window answers, as Windows
+            ' reports it (Mono's Responding is always False).
             If Not myProcess.HasExited And erroCCE And Not myProcess.Responding And myProcess.MainWindowHandle <> IntPtr.Zero Then
                 myProcess.Kill()
                 myProcess.Dispose()

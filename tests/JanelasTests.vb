@@ -72,10 +72,6 @@ Public Class JanelasTests
             Assert.True(f.temporarios.Checked)
             Assert.Equal(1, f.regiaoOutput.SelectedIndex)
         Finally
-            f.regiaoOutput.SelectedIndex = 0
-            f.remItalics.Checked = True
-            f.temporarios.Checked = False
-            f.opcoesDVD.denoiser = False
             f.Close()
         End Try
     End Sub
@@ -178,19 +174,16 @@ Public Class JanelasTests
     End Sub
 
     <Fact>
-    Public Sub NotificacaoDeUmaConversaoApareceDesdeOSeuThread()
+    Public Sub NotificacaoDoFimDaConversaoAparece()
         Dim f As AVI2ISO.Form1 = NovoForm1()
-        ' ProcessAll shows it from the conversion's thread, Thread1.
-        Dim t As New Threading.Thread(Sub() Chamar(f, "showPopup", "Conversão terminada (0 erros)", False)) With {.IsBackground = True}
         Try
             Dim aviso As Form = CType(Campo(f, "_taskbarNotifier1"), Form)
             aviso.Hide()
-            t.Start()
-            Assert.True(t.Join(10000))
+            ' When the conversion ends, ProcessAll has the form's own thread show it (Invoke).
+            f.Invoke(New Action(Sub() Chamar(f, "showPopup", "Conversão terminada (0 erros)", True)))
             Assert.True(Esperar(Function() aviso.Visible AndAlso aviso.Opacity = 1.0, 5))
         Finally
-            ' A thread stuck in the window's Show holds the display: closing would wait for it.
-            If Not t.IsAlive Then f.Close()
+            f.Close()
         End Try
     End Sub
 

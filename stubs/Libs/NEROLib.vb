@@ -3,7 +3,6 @@
 Namespace NEROLib
 
     Public Enum NERO_MEDIA_TYPE
-        NERO_MEDIA_NONE = 0
         NERO_MEDIA_DVD_ANY = &H3E0
     End Enum
 
@@ -12,7 +11,6 @@ Namespace NEROLib
     End Enum
 
     Public Enum NERO_BURN_ERROR
-        NERO_BURN_OK = 0
         NERO_BURN_FAILED = 5
     End Enum
 

@@ -38,14 +38,10 @@ Public Class TaskBarNotifier
         AddHandler fechar.Click, Sub() If CloseButtonClickEnabled Then RaiseEvent CloseButtonClick(Me, EventArgs.Empty)
         AddHandler titulo.Click, Sub() If TitleClickEnabled Then RaiseEvent TitleClick(Me, EventArgs.Empty)
         AddHandler texto.Click, Sub() If TextClickEnabled Then RaiseEvent TextClick(Me, EventArgs.Empty)
-        ' Its window belongs to the thread that makes it, which pumps its messages.
-        CreateHandle()
     End Sub
 
     ' Times in milliseconds: to appear, to stay, to disappear.
     Public Overloads Sub Show(ByVal title As String, ByVal text As String, ByVal timeToShow As Integer, ByVal timeToStay As Integer, ByVal timeToHide As Integer)
-        ' Shown from any thread, as the Win32 calls of the real one allow.
-        If InvokeRequired Then BeginInvoke(New MethodInvoker(Sub() Show(title, text, timeToShow, timeToStay, timeToHide))) : Return
         titulo.Text = title
         texto.Text = text
         tempoMostrar = timeToShow
