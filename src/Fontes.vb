@@ -61,7 +61,9 @@ Module Fontes
         ' before the call.
         osInf.dwOSVersionInfoSize = Marshal.SizeOf(osInf)
 
-        ' A result other than 1 skips all checks and ends at Undetermined_OS.
+        ' A result other than 1 skips all checks and ends at Undetermined_OS, as does a call that
+        ' cannot run (no kernel32).
+        On Error GoTo semKernel
         If GetVersionEx(osInf) = 1 Then
             Select Case osInf.dwPlatformId
                 Case VER_PLATFORM_WIN32s
@@ -127,6 +129,7 @@ Module Fontes
             End Select
         End If
         ' Reached when the call fails or no branch above returned.
+semKernel:
         Return WindowsVersion.Undetermined_OS
     End Function
 

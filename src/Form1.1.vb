@@ -17,6 +17,7 @@ Partial Public Class Form1
         If jobsList.Items.Count = 0 Then
             CalcularTarefas()
             converterFilme(-1)
+            apagarTemporarios(WorkingPath)
         Else
             For j = 0 To jobsList.Items.Count - 1
                 DelegateCarregarJob(j)
@@ -26,6 +27,8 @@ Partial Public Class Form1
                 If j = 0 Then CalcularTarefas()
                 converterFilme(j)
                 If cancelado() Then Exit Sub
+                ' Joined jobs keep their files until the joined DVD is authored (autorJobs).
+                If Not JuntarJobs.Checked Then apagarTemporarios(WorkingPath)
                 limparMemoriaJobs()
             Next
             If JuntarJobs.Checked Then autorJobs()
@@ -155,7 +158,11 @@ Partial Public Class Form1
         If cancelado() Then Exit Sub
         mpeg = WorkingPath & "multiplex.mpg"
         If ListBox2.Items.Count > 0 And Not criticalError And Not colarLegendas Then
-            mpeg = muxLegendas(IIf(juntar, "Muxed_File_subbed_" & jobInx & ".mpg", "Muxed_File_subbed.mpg"))
+            If juntar Then
+                mpeg = muxLegendas("Muxed_File_subbed_" & jobInx & ".mpg")
+            Else
+                mpeg = muxLegendas("Muxed_File_subbed.mpg")
+            End If
             actualizarProgresso()
         End If
 
@@ -212,6 +219,24 @@ Partial Public Class Form1
         End If
         autorDVD(Replace(xml, "#TITLES#", titulos), "")
         If Not erroDVD Then makeVSOISO()
+        For j = 0 To jobsList.Items.Count - 1
+            apagarTemporarios(job(j).pastaTrabalho)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Once the DVD of WorkingPath is authored, the temporaries of a film's working folder go
+    ''' through deleteTmpAC3 (kept when "Manter temporários" is ticked): every file but the image;
+    ''' the DVD folder stays. An MKV source also loses its index caches (deleteTmpMKV).
+    ''' </summary>
+    Private Sub apagarTemporarios(ByVal pasta As String)
+        On Error Resume Next
+        Dim ficheiro As String
+        If Not IO.File.Exists(WorkingPath & "dvd\VIDEO_TS\VIDEO_TS.IFO") Then Exit Sub
+        For Each ficheiro In IO.Directory.GetFiles(pasta)
+            If IO.Path.GetFileName(ficheiro) <> "DVDImage.iso" Then deleteTmpAC3(ficheiro)
+        Next
+        If VideoGen.tipo = "MKV" And Not manterTemporarios Then deleteTmpMKV()
     End Sub
 
     ''' <summary>
@@ -227,7 +252,11 @@ Partial Public Class Form1
         End If
         EraseDirectory(WorkingPath & "dvd")
         xml = Replace(xml, "#DESTINO#", WorkingPath & "dvd")
-        xml = Replace(xml, "#REGIAO#", IIf(regiaoOutput.SelectedIndex = 0, "pal", "ntsc"))
+        If regiaoOutput.SelectedIndex = 0 Then
+            xml = Replace(xml, "#REGIAO#", "pal")
+        Else
+            xml = Replace(xml, "#REGIAO#", "ntsc")
+        End If
         xml = Replace(xml, "#MPEG#", mpeg)
         xml = Replace(xml, "#CAPS#", DVDCaps)
         escreveBAT(xml, WorkingPath & "DVDAuthor.xml")
@@ -317,8 +346,13 @@ Partial Public Class Form1
         xml = Replace(xml, "#CHARSET#", charset)
         xml = Replace(xml, "#FPS#", Replace(AviInfo.frameRate.ToString, ",", "."))
         xml = Replace(xml, "#LARGURA#", "720")
-        xml = Replace(xml, "#ALTURA#", IIf(regiaoOutput.SelectedIndex = 0, "576", "480"))
-        xml = Replace(xml, "#REGIAO#", IIf(regiaoOutput.SelectedIndex = 0, "PAL", "NTSC"))
+        If regiaoOutput.SelectedIndex = 0 Then
+            xml = Replace(xml, "#ALTURA#", "576")
+            xml = Replace(xml, "#REGIAO#", "PAL")
+        Else
+            xml = Replace(xml, "#ALTURA#", "480")
+            xml = Replace(xml, "#REGIAO#", "NTSC")
+        End If
         escreveBAT(xml, WorkingPath & "legendas.xml")
         escreveBAT("""" & startupfolder & "dvdauthor\spumux"" """ & WorkingPath & "legendas.xml"" < """ & WorkingPath & "multiplex.mpg"" > """ & WorkingPath & saida & """", WorkingPath & "spumux.bat")
 
@@ -356,7 +390,14 @@ Partial Public Class Form1
         estilo = Replace(estilo, "#COR2#", v_corcaixa)
         estilo = Replace(estilo, "#MARGEM#", margem.Text)
         ' right, left, center are the SSA alignments 3, 1, 2.
-        estilo = Replace(estilo, "#ALINHAMENTO#", Choose(alinhamentoHorizontal.SelectedIndex + 1, "3", "1", "2"))
+        Select Case alinhamentoHorizontal.SelectedIndex
+            Case 0
+                estilo = Replace(estilo, "#ALINHAMENTO#", "3")
+            Case 1
+                estilo = Replace(estilo, "#ALINHAMENTO#", "1")
+            Case 2
+                estilo = Replace(estilo, "#ALINHAMENTO#", "2")
+        End Select
         estilo = Replace(estilo, "#CAIXA#", tamanhoCaixa.Text)
         escreveBAT(estilo, WorkingPath & "legendas.srt.style")
     End Sub

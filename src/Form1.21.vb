@@ -51,7 +51,7 @@ Partial Public Class Form1
 
             ElseIf otherThanAVI And VideoGen.tipo = "MKV" Then 'Ficheiros MKV
 
-                prepareECL_SP1_MKV()
+                prepareECL_SP1_MKV_AC3()
 
             ElseIf StereoUpmix.Checked Then
 

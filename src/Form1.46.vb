@@ -12,10 +12,6 @@ Partial Public Class Form1
         prepararECL(1, False)
     End Sub
 
-    Private Sub prepareECL_SP1_MKV()
-        prepararECL(1, False)
-    End Sub
-
     Private Sub prepareECL_SP1_upmix()
         prepararECL(1, False)
     End Sub
@@ -181,9 +177,10 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Writes script.avs through criarScriptAVS and hcenc.ini (the HCEnc\HC*.ini that
-    ''' loadHCtemplate picks by matrix, plus this job's lines) in WorkingPath, then runs HCEnc on
-    ''' it to encode video.mpv. One pass encodes at the quantizer of HCQuant, capped by the maximum
-    ''' bitrate; otherwise at the average bitrate. hcSilent hides the encoder's window.
+    ''' loadHCtemplate picks by matrix, its tokens filled as Trata_QuENC fills its options) in
+    ''' WorkingPath, then runs HCEnc on it to encode video.mpv. One pass encodes at the quantizer of
+    ''' HCQuant, capped by the maximum bitrate; otherwise at the average bitrate. hcSilent hides the
+    ''' encoder's window.
     ''' </summary>
     Private Sub Trata_HCEnc()
         Dim ini As String = loadHCtemplate()
@@ -193,22 +190,22 @@ Partial Public Class Form1
 
         criarScriptAVS()
 
-        ini = ini & vbCrLf & "*INFILE " & WorkingPath & "script.avs" & vbCrLf
-        ini = ini & "*OUTFILE " & VideoFile & vbCrLf
+        ini = Replace(ini, "#AVS#", WorkingPath & "script.avs")
+        ini = Replace(ini, "#OUTPUT#", VideoFile)
         If jobsList.Items.Count > 0 And JuntarJobs.Checked And txtBitrateJobs.Text <> "" Then
-            ini = ini & "*BITRATE " & txtBitrateJobs.Text & vbCrLf
+            ini = Replace(ini, "#BITRATE#", txtBitrateJobs.Text)
         Else
-            ini = ini & "*BITRATE " & txtBitrate.Text & vbCrLf
+            ini = Replace(ini, "#BITRATE#", txtBitrate.Text)
         End If
-        ini = ini & "*MAXBITRATE " & maxbitrate & vbCrLf
-        If pass1.Checked Then ini = ini & "*CQ_MAXBITRATE " & HCQuant.Text & vbCrLf
+        ini = Replace(ini, "#MAXB#", maxbitrate)
         ' Fast, Normal or Best.
-        ini = ini & "*PROFILE " & LCase(dropHCTemplate.Text) & vbCrLf
+        ini = Replace(ini, "#PROFILE#", LCase(dropHCTemplate.Text))
         If opcoesDVD.widescreen = 1 Or (opcoesDVD.widescreen <> 0 And opcoesDVD.source_widescreen <> 0) Then
-            ini = ini & "*ASPECTRATIO 16:9" & vbCrLf
+            ini = Replace(ini, "#RATIO#", "16:9")
         Else
-            ini = ini & "*ASPECTRATIO 4:3" & vbCrLf
+            ini = Replace(ini, "#RATIO#", "4:3")
         End If
+        If pass1.Checked Then ini = ini & "*CQ_MAXBITRATE " & HCQuant.Text & vbCrLf
         If IntelQuad.Checked Then ini = ini & "*SMP" & vbCrLf
 
         escreveBAT(ini, WorkingPath & "hcenc.ini")

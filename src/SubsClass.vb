@@ -163,14 +163,19 @@ Public Class SubsClass
     End Sub
 
     ''' <summary>
-    ''' Applies the custom dictionary when useDic is checked, then writes texto1 and texto2 to
-    ''' legendas.srt.
+    ''' Applies the custom dictionary when useDic is checked and drops the italic tags when
+    ''' remItalics is, then writes texto1 and texto2 to legendas.srt.
     ''' </summary>
     Private Sub Gravar(ByVal texto1 As String, ByVal texto2 As String)
         If formObj.useDic.Checked = True Then
             loadDic()
             texto1 = dicionario(texto1)
             texto2 = dicionario(texto2)
+        End If
+        ' "Remover itálicos": the <i> and </i> tags go, in either case.
+        If formObj.remItalics.Checked = True Then
+            texto1 = Replace(Replace(texto1, "<i>", "", , , CompareMethod.Text), "</i>", "", , , CompareMethod.Text)
+            texto2 = Replace(Replace(texto2, "<i>", "", , , CompareMethod.Text), "</i>", "", , , CompareMethod.Text)
         End If
         Dim subFile As System.IO.StreamWriter
         ' Output overwrites legendas.srt. It is written as UTF-8 for fixed subtitles, otherwise in

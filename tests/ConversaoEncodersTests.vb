@@ -5,11 +5,13 @@ Public Class ConversaoEncodersTests
     Private relatorio As String
 
     ' Iniciar on the film with the advanced interface (QuEnc, PAL, two passes unless ajustar says
-    ' otherwise); asserts the image holds the DVD dvdauthor made and returns the working folder.
+    ' otherwise, temporaries kept); asserts the image holds the DVD and returns the working folder.
     Private Function Converter(ByVal filme As String, Optional ByVal ajustar As Action(Of AVI2ISO.Form1) = Nothing) As String
         Dim chave As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Freeware\AVI2ISO209")
         chave.SetValue("TipoUser", 2)
         chave.SetValue("pathCCE1", IO.Path.Combine(Pasta, "CCE\cctspt.exe"))
+        chave.SetValue("pathCCE2", IO.Path.Combine(Pasta, "CCE\ccew.exe"))
+        chave.SetValue("pathVSO", IO.Path.Combine(Pasta, "VSO\ConvertXtoDvd.exe"))
         Dim trabalho As String = PastaNova()
         Dim f As AVI2ISO.Form1 = NovoForm1()
         Try
@@ -24,6 +26,7 @@ Public Class ConversaoEncodersTests
             f.showScript.Checked = False
             f.audioExterno.Text = ""
             f.fazerISO.Checked = True
+            f.temporarios.Checked = True
             If ajustar IsNot Nothing Then ajustar(f)
             f.Button5.PerformClick()
             Assert.True(Esperar(Function() f.Thread1 IsNot Nothing AndAlso Not f.Thread1.IsAlive, 120))
@@ -57,6 +60,24 @@ Public Class ConversaoEncodersTests
         Assert.NotEqual("", qfactor)
         Assert.Contains("quality=" & qfactor, IO.File.ReadAllLines(IO.Path.Combine(trabalho, "template.ecl")))
         Assert.Equal("mpeg2video", Sonda(IO.Path.Combine(trabalho, "multiplex.mpg"), "v", "codec_name"))
+    End Sub
+
+    ' The other encoders -- CCE SP2, FreeEnc, HCEnc, ConvertXtoDVD, FFMPEG -- each take the film to
+    ' the image; HCEnc's settings file names each key once, with no token left.
+    <Theory>
+    <InlineData(1)>
+    <InlineData(3)>
+    <InlineData(4)>
+    <InlineData(5)>
+    <InlineData(6)>
+    Public Sub CadaEncoderLevaOFilmeAImagem(ByVal encoder As Integer)
+        Dim trabalho As String = Converter(Video("filme.avi", "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2"), Sub(f) f.Encoder.SelectedIndex = encoder)
+        If encoder = 4 Then
+            Dim ini As String = IO.File.ReadAllText(IO.Path.Combine(trabalho, "hcenc.ini"))
+            Dim chaves As String() = ini.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Split(" "c)(0)).ToArray()
+            Assert.Equal(chaves.Distinct().Count(), chaves.Length)
+            Assert.DoesNotContain("#", ini)
+        End If
     End Sub
 
     ' A source not at 25 fps is shown at 25 on a PAL DVD: each audio branch speeds its track up

@@ -8,7 +8,7 @@ Public Class ConversaoOpcoesTests
     Private Const AVI As String = "-c:v mpeg4 -c:a libmp3lame -ar 48000 -ac 2"
 
     ' Form1 with the options an earlier test may have left in prefs.tpl set back: QuENC, chapters every
-    ' N minutes, one thread, an ISO, no burn.
+    ' N minutes, one thread, an ISO, no burn; the temporaries kept.
     Private Function Abrir() As AVI2ISO.Form1
         Dim f As AVI2ISO.Form1 = NovoForm1()
         f.Encoder.SelectedIndex = 2
@@ -16,6 +16,7 @@ Public Class ConversaoOpcoesTests
         f.dualcore.Checked = False
         f.fazerISO.Checked = True
         f.burn.Checked = False
+        f.temporarios.Checked = True
         Return f
     End Function
 
@@ -83,10 +84,10 @@ Public Class ConversaoOpcoesTests
         End Try
     End Sub
 
-    ' A subtitle file of one line, shown from 0.5 s to 2 s.
+    ' A subtitle file of one line, shown from 0.5 s to 2 s, with italic tags in both cases.
     Private Function Legenda() As String
         Dim srt As String = IO.Path.Combine(PastaNova(), "filme.srt")
-        IO.File.WriteAllText(srt, "1" & vbCrLf & "00:00:00,500 --> 00:00:02,000" & vbCrLf & "Olá mundo" & vbCrLf & vbCrLf)
+        IO.File.WriteAllText(srt, "1" & vbCrLf & "00:00:00,500 --> 00:00:02,000" & vbCrLf & "Olá <i>mundo</I>" & vbCrLf & vbCrLf)
         Return srt
     End Function
 
@@ -101,6 +102,13 @@ Public Class ConversaoOpcoesTests
             Dim relatorio As String = Converter(f, trabalho)
             Assert.Contains("Legendas adicionadas", relatorio)
             Assert.Contains("codec_name=dvd_subtitle", Sonda(DoIso(trabalho, "VTS_01_1.VOB"), "-show_entries stream=codec_name"))
+            ' The default font (Microsoft Sans Serif) has its file in the font list; "Remover itálicos" is ticked.
+            Assert.DoesNotContain("Tipo de fonte inválida para legendas", Caixas)
+            Assert.Contains("font=""/usr/share/fonts/opentype/urw-base35/NimbusSans-Regular.otf""", IO.File.ReadAllText(IO.Path.Combine(trabalho, "legendas.xml")))
+            Assert.Contains(" mundo" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(trabalho, "legendas.srt")))
+            f.fonteLegendas.SelectedIndex = f.fonteLegendas.FindStringExact("DejaVu Sans")
+            Chamar(f, "muxLegendas", "outra.mpg")
+            Assert.Contains("font=""/usr/share/fonts/truetype/dejavu/DejaVuSans.ttf""", IO.File.ReadAllText(IO.Path.Combine(trabalho, "legendas.xml")))
         Finally
             f.Close()
         End Try
@@ -114,8 +122,13 @@ Public Class ConversaoOpcoesTests
             f.AdicionarFilme(Video("filme.avi", AVI))
             Chamar(f, "adicionarLegenda", Legenda())
             f.legendasColadas.Checked = True
+            f.fonteLegendas.SelectedIndex = f.fonteLegendas.FindStringExact("DejaVu Serif")
+            f.remItalics.Checked = False
             Converter(f, trabalho)
             Assert.Contains("TextSub", IO.File.ReadAllText(IO.Path.Combine(trabalho, "script.avs")))
+            Assert.DoesNotContain("Tipo de fonte inválida para legendas", Caixas)
+            Assert.Contains("Style: Default,DejaVu Serif,", IO.File.ReadAllText(IO.Path.Combine(trabalho, "legendas.srt.style")))
+            Assert.Contains("<i>mundo</I>", IO.File.ReadAllText(IO.Path.Combine(trabalho, "legendas.srt")))
             Dim fluxos As String = Sonda(DoIso(trabalho, "VTS_01_1.VOB"), "-show_entries stream=codec_name")
             Assert.Contains("codec_name=mpeg2video", fluxos)
             Assert.DoesNotContain("dvd_subtitle", fluxos)
@@ -218,8 +231,10 @@ Public Class ConversaoOpcoesTests
             f.useImgBurn.Checked = True
             f.useImgBurn.PerformClick()
             Dim relatorio As String = Converter(f, trabalho)
+            ' The burner answers 0 only for the DVD-Video image its /SRC names.
             Assert.Contains("DVD Pronto", relatorio)
             Assert.True(f.DVDPronto)
+            Assert.Contains("/SRC " & f.WorkingPath & "DVDImage.iso", f.processo.args)
         Finally
             f.Close()
         End Try
@@ -236,6 +251,7 @@ Public Class ConversaoOpcoesTests
             f.UseNero.PerformClick()
             Dim relatorio As String = Converter(f, trabalho)
             Assert.Contains("DVD ready", relatorio)
+            Assert.Contains("no burner on this machine: " & f.WorkingPath & "DVDImage.iso was not written", relatorio)
         Finally
             f.Close()
         End Try

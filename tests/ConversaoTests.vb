@@ -17,6 +17,8 @@ Public Class ConversaoTests
             Assert.DoesNotContain("ERRO", relatorio)
             ' The image holds the DVD-Video that dvdauthor made from the encoded streams.
             Assert.Contains("VTS_01_1.VOB", ListaIso(IO.Path.Combine(trabalho, "DVDImage.iso")))
+            ' "Manter temporários" is not ticked: of the working folder's files only the image stays.
+            Assert.Equal({"DVDImage.iso"}, IO.Directory.GetFiles(trabalho).Select(Function(n) IO.Path.GetFileName(n)))
             ' The form is given back.
             Assert.True(f.Button5.Enabled)
         Finally

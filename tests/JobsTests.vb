@@ -171,11 +171,12 @@ Public Class JobsTests
 
             f.Button5.PerformClick()
             Assert.True(Esperar(Function() f.Thread1 IsNot Nothing AndAlso Not f.Thread1.IsAlive, 300))
-            ' autorJobs authors into the last job's folder, with gerarJobsMenu's titles menu.
-            Assert.True(IO.File.Exists(IO.Path.Combine(w2, "audio_menu.ac3")))
-            Assert.True(IO.File.Exists(IO.Path.Combine(w2, "caps_menu.mpg")))
-            Assert.True(IO.File.Exists(IO.Path.Combine(w2, "DVDImage.iso")))
+            ' autorJobs authors into the last job's folder, with gerarJobsMenu's titles menu, from the
+            ' films each job kept; then the temporaries of both go, and the image stays.
+            Assert.True(IO.File.Exists(IO.Path.Combine(w2, "dvd", "VIDEO_TS", "VIDEO_TS.VOB")))
             Assert.Equal(2, Titulos(IO.Path.Combine(w2, "dvd")))
+            Assert.Equal({"DVDImage.iso"}, IO.Directory.GetFiles(w2).Select(Function(n) IO.Path.GetFileName(n)))
+            Assert.Empty(IO.Directory.GetFiles(w1))
             Assert.False(IO.Directory.Exists(IO.Path.Combine(w1, "dvd")))
         Finally
             defs.Dispose()

@@ -1,4 +1,4 @@
-' Stand-ins for the DVD and media tools (dvdauthor\dvdauthor, dvdauthor\spumux, DVDAuthor\muxman.exe, DVDAuthor\mediainfo.exe, DVDAuthor\MeI.exe, Matroska\mkvinfo.exe, Matroska\mkvextract.exe), handed on to Debian's dvdauthor, spumux, mplex, mediainfo and mkvtoolnix.
+' Stand-ins for the DVD and media tools (dvdauthor\dvdauthor, dvdauthor\spumux, DVDAuthor\muxman.exe, DVDAuthor\mediainfo.exe, DVDAuthor\MeI.exe, Matroska\mkvinfo.exe, Matroska\mkvextract.exe), handed on to Debian's dvdauthor, spumux, mplex, mediainfo and mkvtoolnix; and the burner DVDAuthor\imgburn.exe, which checks its image with isoinfo.
 Imports System.IO
 Imports System.Text
 Imports System.Text.RegularExpressions
@@ -155,6 +155,27 @@ Module DvdTools
             l.Add(If(m.Success, (CInt(m.Groups(1).Value) - 1) & ":" & Caminho(m.Groups(2).Value), a))
         Next
         Return Correr("mkvextract", l)
+    End Function
+
+    ' imgburn /MODE ISOWRITE /SRC image.iso ...: a burner, a device this machine does not have, so
+    ' nothing is written; its answer comes from what it is given: 0 for an image that exists and holds
+    ' a DVD-Video (VIDEO_TS), otherwise 1 with the reason.
+    Function ImgBurn(ByVal args() As String) As Integer
+        Dim imagem As String = Caminho(Opcao(args, "-src"))
+        Dim motivo As String = ""
+        If Opcao(args, "-mode").ToUpper() <> "ISOWRITE" Then
+            motivo = "only /MODE ISOWRITE is stood in"
+        ElseIf imagem = "" OrElse Not File.Exists(imagem) Then
+            motivo = "no image at /SRC " & imagem
+        ElseIf Not Ler("isoinfo", {"-f", "-i", imagem}).ToUpper().Contains("/VIDEO_TS/") Then
+            motivo = imagem & " holds no DVD-Video (VIDEO_TS)"
+        End If
+        If motivo <> "" Then
+            Console.Error.WriteLine("imgburn (stand-in): " & motivo)
+            Return 1
+        End If
+        Console.WriteLine("imgburn (stand-in): " & imagem & " holds a DVD-Video; no burner on this system, nothing written")
+        Return 0
     End Function
 
 End Module

@@ -6,7 +6,7 @@ Module Encoders
 
     ' The value after an option ("-o file"), or "".
     ' An option is written -name, or /name as FreeEnc takes it.
-    Private Function Opcao(ByVal args As IList(Of String), ByVal nome As String) As String
+    Function Opcao(ByVal args As IList(Of String), ByVal nome As String) As String
         For i As Integer = 0 To args.Count - 2
             If args(i).ToLower().Replace("/", "-") = nome Then Return args(i + 1)
         Next

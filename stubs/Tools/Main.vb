@@ -32,8 +32,9 @@ Module Ferramentas
                 Case "mediainfo", "mei" : Return DvdTools.MediaInfo(args)
                 Case "mkvinfo" : Return DvdTools.MkvInfo(args)
                 Case "mkvextract" : Return DvdTools.MkvExtract(args)
-                Case "imgburn", "dvddecrypter", "regsvr32", "regedit"
-                    ' A burner, a DVD reader and two parts of Windows: nothing to do here.
+                Case "imgburn" : Return DvdTools.ImgBurn(args)
+                Case "dvddecrypter", "regedit"
+                    ' A DVD reader and a part of Windows: nothing to do here.
                     Console.WriteLine(nome & " (stand-in): nothing burned, read or registered on this system")
                     Return 0
             End Select
