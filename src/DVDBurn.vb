@@ -25,7 +25,8 @@ Public Module DVDBurn
             formObj.DVDDrives.Items.Add(UCase(mDrives.Item(counter).DriveLetter) + ": " + mDrives.Item(counter).DeviceName)
         Next
 
-        ' With no DVD drive found the list is empty and index 0 throws.
+        ' With no DVD drive found the list is empty, so there is nothing to select.
+        If mDrives.Count = 0 Then Exit Sub
         formObj.DVDDrives.SelectedIndex = 0
 
         dvdDrive = changeDrive(formObj.DVDDrives.SelectedIndex)
@@ -51,6 +52,10 @@ Public Module DVDBurn
     End Sub
 
     Private Sub dvdDrive_OnDoneBurn(ByRef StatusCode As NEROLib.NERO_BURN_ERROR) Handles dvdDrive.OnDoneBurn
+        If StatusCode <> NEROLib.NERO_BURN_ERROR.NERO_BURN_OK Then
+            formObj.DelegateRelatorio("(ERROR) DVD burn failed " & mNero.LastError + "!", True)
+            Exit Sub
+        End If
         formObj.DelegateRelatorio("(OK) DVD ready " & mNero.LastError + "!", True)
         formObj.DVDPronto = True
     End Sub

@@ -250,7 +250,8 @@ Public Class ConversaoOpcoesTests
             f.UseNero.Checked = True
             f.UseNero.PerformClick()
             Dim relatorio As String = Converter(f, trabalho)
-            Assert.Contains("DVD ready", relatorio)
+            Assert.Contains("(ERROR) DVD burn failed", relatorio)
+            Assert.False(f.DVDPronto)
             Assert.Contains("no burner on this machine: " & f.WorkingPath & "DVDImage.iso was not written", relatorio)
         Finally
             f.Close()

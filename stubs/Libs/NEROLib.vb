@@ -11,6 +11,7 @@ Namespace NEROLib
     End Enum
 
     Public Enum NERO_BURN_ERROR
+        NERO_BURN_OK = 0
         NERO_BURN_FAILED = 5
     End Enum
 
