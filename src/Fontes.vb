@@ -140,7 +140,7 @@ semKernel:
     Public Function RegValue(ByVal Hive As Microsoft.Win32.RegistryHive, _
                     ByVal Key As String, ByVal ValueName As String, _
                     Optional ByRef ErrInfo As String = "") As String
-        Dim SubKey As Microsoft.Win32.RegistryKey
+        Dim SubKey As Microsoft.Win32.RegistryKey = Nothing
         Dim BaseKey As Microsoft.Win32.RegistryKey
         Dim Value As String = ""
 
@@ -171,6 +171,9 @@ semKernel:
         Catch ex As Exception
             ErrInfo = ex.Message
         Finally
+            If Not SubKey Is Nothing Then
+                SubKey.Close()
+            End If
             ' A missing value leaves Nothing, which VB's = treats as equal to "". A non-empty
             ' ErrInfo passed in by the caller also suppresses this text.
             If ErrInfo = "" And Value = "" Then
