@@ -299,7 +299,7 @@ Partial Public Class Form1
 
                     If Not InStr(fpsRATEc, "29") = 0 Then
 
-                        makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) -azid( -L -3db -c normal -s stereo -g max ) -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r 29970 23970 ) -ac3enc( -b " & audioBitrate & " ) "
+                        makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) -azid( -L -3db -c normal -s stereo -g max ) -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r 29970 25000 ) -ac3enc( -b " & audioBitrate & " ) "
 
                     ElseIf Not InStr(fpsRATEc, "30") = 0 Then
 
