@@ -58,7 +58,7 @@ Partial Public Class Form1
 
         ' wavi writes the script's audio to stdout ("-") and aften reads stdin ("-"). -acmod 7 is
         ' the A/52 3/2 channel layout (L, C, R, SL, SR).
-        Dim merge_line As String = " " & Me.WorkingPath & "scripta.avs - | """ & startupfolder & "avi2wav\aften.exe"" -acmod 7 -pad 0  -readtoeof 1 -v 0 -b 384 - """ & Me.WorkingPath & "audio_map.ac3"""
+        Dim merge_line As String = " """ & Me.WorkingPath & "scripta.avs"" - | """ & startupfolder & "avi2wav\aften.exe"" -acmod 7 -pad 0  -readtoeof 1 -v 0 -b 384 - """ & Me.WorkingPath & "audio_map.ac3"""
 
         Dim merge_run As String = """" & startupfolder & "avi2wav\wavi.exe""" & merge_line
 
@@ -386,8 +386,7 @@ Partial Public Class Form1
         AudioProcess(processo)
 
         ' This retry runs when audio.ac3 is missing or at most 1 byte. It encodes again with -2ch
-        ' in place of the chosen bitrate. In the NTSC branch it also retimes 29.97 and 30 fps
-        ' sources to 23970.
+        ' in place of the chosen bitrate, with the same retiming as the first encode.
         If GetSize(WorkingPath & "audio.ac3") <= 1 Or Not System.IO.File.Exists(WorkingPath & "audio.ac3") Then
 
             If regiaoOutput.SelectedIndex = 0 Then
@@ -419,13 +418,13 @@ Partial Public Class Form1
             Else
                 If InStr(fps, "29") Then
 
-                    BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r 29970 23970 ) -ac3enc( -2ch ) "
+                    BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -2ch ) "
                     fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
 
 
                 ElseIf InStr(fps, "30") Then
 
-                    BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r 30000 23970 ) -ac3enc( -2ch ) "
+                    BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -2ch ) "
                     fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
 
                 ElseIf InStr(fps, "23") Then
