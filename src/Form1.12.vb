@@ -175,7 +175,7 @@ Partial Public Class Form1
         ' empty and BES.BAT holds only the besweet path.
         Dim taxaFrames As String = AviInfo.frameRate.ToString()
         Dim AUdioPathData As String = GetDosPath(WorkingPath & "audio.wav")
-        If AUdioPathData = "" Then AUdioPathData = Chr(34) & WorkingPath & "audio.wav" & Chr(34)
+        If AUdioPathData = "" Then AUdioPathData = WorkingPath & "audio.wav"
 
         Dim AC3Path As String = GetDosPath(WorkingPath & "audio.ac3")
         If AC3Path = "" Then AC3Path = Chr(34) & WorkingPath & "audio.ac3" & Chr(34)
@@ -417,7 +417,7 @@ Partial Public Class Form1
         ' wavi writes the decoded script to stdout and aften reads it from stdin. acmod 7 selects
         ' the 3/2 channel layout. readtoeof makes aften read until the pipe closes instead of
         ' trusting the length in the piped WAV header.
-        audioCmd2 = " " & WorkingPath & "scripta.avs - | " & _
+        audioCmd2 = " " & Chr(34) & WorkingPath & "scripta.avs" & Chr(34) & " - | " & _
                         Chr(34) & startupfolder & "avi2wav\aften.exe" & Chr(34) & " -acmod 7 -pad 0 " & _
                         " -readtoeof 1 -v 0 -b 384" & _
                         " - " & Chr(34) & WorkingPath & "audio.ac3" & Chr(34)
