@@ -68,13 +68,13 @@ Partial Public Class Form1
         If GetSize(WorkingPath & "audio.wav") <= 1 Then
             Dim filesd As String
             If UserBox.Items.Count > 1 Then
-                filesd = WorkingPath & "avi_muxed.avi"
+                filesd = Chr(34) & WorkingPath & "avi_muxed.avi" & Chr(34)
             Else
                 filesd = Chr(34) & UserBox.Items(0) & Chr(34)
             End If
 
             processo.programa = """" & startupfolder & "avi2wav\AVI2WAVCMD.exe" & """"
-            processo.args = filesd + " " + WorkingPath + "audio.wav"
+            processo.args = filesd + " " + Chr(34) + WorkingPath + "audio.wav" + Chr(34)
             processo.hide = True
             AudioProcess(processo)
         End If
