@@ -208,12 +208,12 @@ Partial Public Class Form1
                 End If
             Else
                 If Not (InStr(fps, "29") = 0) Then
-                    ' The retry's retime ratios for this region differ from the first pass: 29.97
-                    ' and 30 fps are converted here, 23.976 fps is not.
-                    str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r 29970 23970 ) -ac3enc( -2ch ) "
+                    ' The retry's retime ratios for this region match the first pass: only 25 fps
+                    ' is converted.
+                    str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
                     audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "30") = 0) Then
-                    str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r 30000 23970 ) -ac3enc( -2ch ) "
+                    str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
                     audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "23") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
@@ -244,10 +244,10 @@ Partial Public Class Form1
 
 
         Dim ac3 As String = GetDosPath(WorkingPath & "audio_bes.ac3")
-        ac3 = Path.GetFullPath(ac3)
         If ac3 = "" Then
             ac3 = WorkingPath + "audio_bes.ac3"
         End If
+        ac3 = Path.GetFullPath(ac3)
         ' -start takes the delay in milliseconds measured earlier. The result is then looked for
         ' as audio_bes_fixed.ac3.
         Dim strb As String = """" & startupfolder & "delaycut.exe"" -fixcrc fix -start " & audio_delay & " -same """ & ac3 & """"
