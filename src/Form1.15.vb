@@ -168,10 +168,10 @@ Partial Public Class Form1
 
         Dim ac3fixer As String
         besweet_audio = GetDosPath(WorkingPath & "audio_bes.ac3")
-        besweet_audio = System.IO.Path.GetFullPath(besweet_audio)
         If besweet_audio = "" Then
             besweet_audio = WorkingPath & "audio_bes.ac3"
         End If
+        besweet_audio = System.IO.Path.GetFullPath(besweet_audio)
         ' The delay measured earlier is passed as the start offset in ms. The result is read
         ' back below as audio_bes_fixed.ac3.
         ac3fixer = """" & startupfolder & "delaycut.exe"" -fixcrc fix -start " & realDelay & " -same """ & besweet_audio & """"
