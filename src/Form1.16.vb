@@ -72,11 +72,11 @@ Partial Public Class Form1
 
             ' Each side gets half the missing height, so the video sits centred. Math.Round rounds
             ' halves to even: maxH 576 and movH 432 give 72 top and bottom, but movH 431 gives
-            ' 72.5, which rounds to 72, so the padded frame is 575 high.
+            ' 72.5, which rounds to 72 at the top, and the bottom takes the remaining 73.
             padT = CInt(Math.Round((maxH - movH) / 2, 0))
             padL = CInt(Math.Round((maxW - movW) / 2, 0))
 
-            Dim encoderArgs As String = "-i """ & GetDosPath(ListBox1.Items(index)) & """ -f avi -vcodec msmpeg4 -padtop " & padT & " -padbottom " & padT & " -padleft " & padL & " -padright " & padL & " -r 25 -acodec copy -sameq """ & WorkingPath & "res_" & index & ".avi"""
+            Dim encoderArgs As String = "-i """ & GetDosPath(ListBox1.Items(index)) & """ -f avi -vcodec msmpeg4 -padtop " & padT & " -padbottom " & (maxH - movH - padT) & " -padleft " & padL & " -padright " & (maxW - movW - padL) & " -r 25 -acodec copy -sameq """ & WorkingPath & "res_" & index & ".avi"""
             DelegateRelatorio("A converter o vídeo Nº" & index + 1 & " usando codec DivX, aguarde...", True)
             processo.programa = startupfolder & "DVDAuthor\ffmpeg.exe"
             processo.args = encoderArgs
@@ -180,6 +180,12 @@ L0:
                 opcoesDVD.height = 480
             End If
 
+            scriptAvs = scriptAvs & "WIDESCREEN=" & opcoesDVD.widescreen.ToString & vbCrLf
+            scriptAvs = scriptAvs & "Overscan=0" & vbCrLf
+            scriptAvs = scriptAvs & "source_widescreen=" & opcoesDVD.source_widescreen.ToString & vbCrLf
+            scriptAvs = scriptAvs & "Width=" & opcoesDVD.width.ToString & vbCrLf
+            scriptAvs = scriptAvs & "Height=" & opcoesDVD.height.ToString & vbCrLf
+
             Dim DAR As Double = getDAR()
 
             If VideoGen.tipo = "MKV" Then
@@ -188,10 +194,10 @@ L0:
                 ' restore 576. For NTSC: 360 plus 120 gives 480.
                 If VideoGen.Width = "1280" And VideoGen.Height = "544" Then
                     scriptAvs = scriptAvs & "BilinearResize(720," & opcoesDVD.height - 120 & ")" & vbCrLf
-                    scriptAvs = scriptAvs & "AddBorders(0,60,0,60)"
+                    scriptAvs = scriptAvs & "AddBorders(0,60,0,60)" & vbCrLf
                 ElseIf Val(VideoGen.Width) > 1000 And DAR > 2.0 Then
                     scriptAvs = scriptAvs & "BilinearResize(720," & opcoesDVD.height - 120 & ")" & vbCrLf
-                    scriptAvs = scriptAvs & "AddBorders(0,60,0,60)"
+                    scriptAvs = scriptAvs & "AddBorders(0,60,0,60)" & vbCrLf
                 ElseIf opcoesDVD.widescreen < 0 Then
                     scriptAvs = scriptAvs & "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")" & vbCrLf
                 Else
@@ -556,10 +562,17 @@ L0:
 
         MyVar = Replace(MyVar, "#AVS#", """" & WorkingPath & "script.avs""")
         MyVar = Replace(MyVar, "#OUTPUT#", """" & VideoFile & """")
-        Dim bitrate As Integer = CInt(txtBitrate.Text.ToString)
+        Dim bitrate As Integer
+        Try
+            bitrate = CInt(txtBitrate.Text.ToString)
+        Catch ex As Exception
+            Thread1.Resume()
+            Thread1.Priority = ThreadPriority.Normal
+            Exit Sub
+        End Try
 
-        ' Values above 8000 are reset to 5000, not capped at 8000: 9000 becomes 5000. CInt throws
-        ' on an empty or non-numeric box, and then the Resume at the end is never reached.
+        ' Values above 8000 are reset to 5000, not capped at 8000: 9000 becomes 5000. An empty
+        ' or non-numeric box skips the encode, and Thread1 is resumed before leaving.
         If bitrate > 8000 Then bitrate = 5000
 
         ' The joined-jobs bitrate goes in as typed, without the CInt conversion or the 8000 limit
