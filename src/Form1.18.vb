@@ -36,6 +36,8 @@ Partial Public Class Form1
         ' against the current directory.
         tempVideo = AviFiles(0, 0)
         tempVideo = IO.Path.GetFullPath(tempVideo)
+        Dim mkvVideo As String = GetDosPath(tempVideo)
+        If mkvVideo = "" Then mkvVideo = tempVideo
 
         scriptc = ""
 
@@ -74,13 +76,13 @@ Partial Public Class Form1
                         If nomeAC3 = "" Then nomeAC3 = AudioFile
                         tmpAudio = GetDosPath(nomeAC3)
                         ' GetDosPath returns an empty string when no short path is available, so
-                        ' the long name is used with quotes around it.
-                        If tmpAudio = "" Then tmpAudio = """" + nomeAC3 + """"
+                        ' the long name is used instead.
+                        If tmpAudio = "" Then tmpAudio = nomeAC3
                     End If
                 ElseIf VideoGen.tipo = "RMVB" And Not sourceAAC Then
                     demuxOtherMute()
                     tmpAudio = GetDosPath(AudioFile)
-                    If tmpAudio = "" Then tmpAudio = """" + AudioFile + """"
+                    If tmpAudio = "" Then tmpAudio = AudioFile
                 End If
             End If
         End If
@@ -115,16 +117,16 @@ Partial Public Class Form1
                     ' the demuxed file through NicAudio. Any other audio track is read from the
                     ' container by FFAudioSource.
                     If sourceAC3 Then
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "a=NicAC3Source(""" + tmpAudio + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" + vbCrLf
                     ElseIf sourceDTS Then
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "a=NicDTSSource(""" + tmpAudio + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" + vbCrLf
                     Else
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
-                        scriptc += "a=FFAudioSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
+                        scriptc += "a=FFAudioSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" & vbCrLf
                     End If
                 ElseIf VideoGen.tipo = "RMVB" Then
@@ -254,16 +256,16 @@ Partial Public Class Form1
                     scriptc += "DirectShowSource(""" & tempVideo & """).Normalize() }" & vbCrLf
                 ElseIf VideoGen.tipo = "MKV" Then
                     If sourceAC3 Then
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "a=NicAC3Source(""" + tmpAudio + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" + vbCrLf
                     ElseIf sourceDTS Then
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "a=NicDTSSource(""" + tmpAudio + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" + vbCrLf
                     Else
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
-                        scriptc += "a=FFAudioSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
+                        scriptc += "a=FFAudioSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" & vbCrLf
                     End If
                 ElseIf VideoGen.tipo = "RMVB" Then
@@ -367,16 +369,16 @@ Partial Public Class Form1
                     scriptc += "DirectShowSource(""" & tempVideo & """).Normalize() }" & vbCrLf
                 ElseIf VideoGen.tipo = "MKV" Then
                     If sourceAC3 Then
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "a=NicAC3Source(""" + tmpAudio + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" + vbCrLf
                     ElseIf sourceDTS Then
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "a=NicDTSSource(""" + tmpAudio + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" + vbCrLf
                     Else
-                        scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
-                        scriptc += "a=FFAudioSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                        scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
+                        scriptc += "a=FFAudioSource(""" + mkvVideo + """)" + vbCrLf
                         scriptc += "AudioDub(v, a)" & vbCrLf
                     End If
                 ElseIf VideoGen.tipo = "RMVB" Then
@@ -486,16 +488,16 @@ Partial Public Class Form1
                 scriptc += "DirectShowSource(""" & tempVideo & """).Normalize() }" & vbCrLf
             ElseIf VideoGen.tipo = "MKV" Then
                 If sourceAC3 Then
-                    scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                    scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                     scriptc += "a=NicAC3Source(""" + tmpAudio + """)" + vbCrLf
                     scriptc += "AudioDub(v, a)" + vbCrLf
                 ElseIf sourceDTS Then
-                    scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                    scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
                     scriptc += "a=NicDTSSource(""" + tmpAudio + """)" + vbCrLf
                     scriptc += "AudioDub(v, a)" + vbCrLf
                 Else
-                    scriptc += "v=FFmpegSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
-                    scriptc += "a=FFAudioSource(""" + GetDosPath(tempVideo) + """)" + vbCrLf
+                    scriptc += "v=FFmpegSource(""" + mkvVideo + """)" + vbCrLf
+                    scriptc += "a=FFAudioSource(""" + mkvVideo + """)" + vbCrLf
                     scriptc += "AudioDub(v, a)" & vbCrLf
                 End If
             ElseIf VideoGen.tipo = "RMVB" Then
@@ -600,8 +602,9 @@ Partial Public Class Form1
             Sw.Write(scriptc)
             Sw.Close()
         Catch ex As Exception
-            ' After the message, execution continues to PrepareVSO and the converter launch.
+            ' After the message, the routine stops without preparing or launching the converter.
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         ' PrepareVSO receives the resolved source path and the script just written.
