@@ -39,6 +39,7 @@ Partial Public Class Form1
         ' empty string, as the VideoFile fallback shows. TextSub is only written after File.Exists
         ' confirms the long path.
         Dim sub_srt As String = GetDosPath(WorkingPath + "legendas.srt")
+        If sub_srt = "" Then sub_srt = WorkingPath + "legendas.srt"
         Dim OSD As String = ""
         ' DAR is only checked together with a width above 1000. A value above 2.0, such as 2.35,
         ' selects the letterboxed resize.
@@ -1027,8 +1028,8 @@ Partial Public Class Form1
 
         ' Latin-1 stores the accented letters of the Portuguese message as single bytes and writes
         ' no byte-order mark. Characters outside Latin-1, including any in paths, are written as
-        ' '?'. Each run overwrites the file. If writing fails, only a message box appears, and the
-        ' encoder below still starts with whatever script.avs is already in WorkingPath, if any.
+        ' '?'. Each run overwrites the file. If writing fails, a message box appears and the
+        ' encoder below is not started.
         Try
 
             strwrt = New StreamWriter(WorkingPath + "script.avs", False, Encoding.GetEncoding("iso-8859-1"))
@@ -1036,6 +1037,7 @@ Partial Public Class Form1
             strwrt.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         ' Only FLV sources get -sameq. The -target option makes FFmpeg apply its DVD preset for
