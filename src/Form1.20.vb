@@ -33,6 +33,10 @@ Partial Public Class Form1
         srcfile = AviFiles(0, 0)
         srcfile = Path.GetFullPath(srcfile)
 
+        ' When GetDosPath gives an empty string, the long path is used as it is.
+        Dim srcDos As String = GetDosPath(srcfile)
+        If srcDos = "" Then srcDos = srcfile
+
         TFilters = ""
 
         Dim args As String
@@ -82,6 +86,7 @@ Partial Public Class Form1
 
 
         legendas = GetDosPath(WorkingPath + "legendas.srt")
+        If legendas = "" Then legendas = (WorkingPath + "legendas.srt")
 
         If otherThanAVI Then
 
@@ -162,16 +167,16 @@ Partial Public Class Form1
                         ' Video comes from the container via FFmpegSource on the short path. AC3
                         ' or DTS audio comes from the demuxed file in aux; any other audio is read
                         ' straight from the container by FFAudioSource.
-                        TFilters = TFilters + "v=FFmpegSource(""" & (GetDosPath(srcfile)) & """)" & vbCrLf
+                        TFilters = TFilters + "v=FFmpegSource(""" & srcDos & """)" & vbCrLf
                         TFilters = TFilters + "a=NicAC3Source(""" & aux & """)" & vbCrLf
                         TFilters = TFilters + "AudioDub(v, a)" & vbCrLf
                     ElseIf sourceDTS Then
-                        TFilters = TFilters + "v=FFmpegSource(""" & (GetDosPath(srcfile)) & """)" & vbCrLf
+                        TFilters = TFilters + "v=FFmpegSource(""" & srcDos & """)" & vbCrLf
                         TFilters = TFilters + "a=NicDTSSource(""" & aux & """)" & vbCrLf
                         TFilters = TFilters + "AudioDub(v, a)" & vbCrLf
                     Else
-                        TFilters = TFilters + "v=FFmpegSource(""" & (GetDosPath(srcfile)) & """)" & vbCrLf
-                        TFilters = TFilters + "a=FFAudioSource(""" & (GetDosPath(srcfile)) & """)" & vbCrLf
+                        TFilters = TFilters + "v=FFmpegSource(""" & srcDos & """)" & vbCrLf
+                        TFilters = TFilters + "a=FFAudioSource(""" & srcDos & """)" & vbCrLf
                         TFilters = TFilters + "AudioDub(v, a)" & vbCrLf
                     End If
 
@@ -739,6 +744,7 @@ Partial Public Class Form1
             MessageBox.Show(ex.Message, _
                              "Error", MessageBoxButtons.OK, _
                              MessageBoxIcon.Error)
+            If VideoGen.tipo = "MKV" Or VideoGen.tipo = "RMVB" Or VideoGen.tipo = "AVI" Then Exit Sub
         End Try
 
         ' Only MKV, RMVB and AVI sources reach ffmpeg through script.avs. Any other type is passed
