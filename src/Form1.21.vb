@@ -743,7 +743,7 @@ Partial Public Class Form1
 
         nomeAC3 = GetDosPath(WorkingPath & "bes_audio.ac3")
 
-        If nomeAC3 = "" Then bestAUDIOpath = """" & WorkingPath & "bes_audio.ac3" & """" ' Coloca aspas se for necessário
+        If nomeAC3 = "" Then nomeAC3 = """" & WorkingPath & "bes_audio.ac3" & """" ' Coloca aspas se for necessário
 
     End Sub
 
