@@ -159,7 +159,7 @@ Partial Public Class Form1
         ' This rejects a menu folder that contains the full working path. For example, working
         ' folder "C:\w\" with menus in "C:\w\menus". It runs whether or not RadioButton4 is
         ' checked.
-        If (InStr(Path.GetDirectoryName(pathMenuMain), Path.GetFullPath(WorkingPath)) <> 0) Then
+        If (InStr(Path.GetDirectoryName(pathMenuMain) + "\", Path.GetFullPath(WorkingPath)) <> 0) Then
             If language = "english" Then
                 MessageBox.Show("Menus path and working folder must not be the same", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
 
@@ -169,7 +169,7 @@ Partial Public Class Form1
             End If
             Return False
         End If
-        If (InStr(Path.GetDirectoryName(pathMenuCaps), Path.GetFullPath(WorkingPath)) <> 0) Then
+        If (InStr(Path.GetDirectoryName(pathMenuCaps) + "\", Path.GetFullPath(WorkingPath)) <> 0) Then
             If language = "english" Then
                 MessageBox.Show("Menus path and working folder must not be the same", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
 
@@ -459,6 +459,13 @@ er:
 
         Catch ex As Exception
             ' error
+            pExitCode = -1
+            Try
+                myProcess.WaitForExit()
+                pExitCode = myProcess.ExitCode
+            Catch
+            End Try
+            myProcess.Dispose()
         End Try
 
     End Sub
@@ -509,6 +516,13 @@ er:
 
         Catch ex As Exception
             ' error
+            pExitCode = -1
+            Try
+                myProcess.WaitForExit()
+                pExitCode = myProcess.ExitCode
+            Catch
+            End Try
+            myProcess.Dispose()
         End Try
 
     End Sub
@@ -557,9 +571,8 @@ er:
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Minimized
             End If
             myProcess.Start()
-            ' The program gets at most one second and is then killed. No exit code is recorded.
-            myProcess.WaitForExit(1000)
-            myProcess.Kill()
+            ' The program gets at most one second and is then killed if still running. No exit code is recorded.
+            If Not myProcess.WaitForExit(1000) Then myProcess.Kill()
             myProcess.Dispose()
             myProcess.Close()
         Catch ex As Win32Exception
