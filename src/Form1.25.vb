@@ -367,10 +367,9 @@ Partial Public Class Form1
     ''' fastProcess.
     ''' </summary>
     Private Sub makeVSOISO()
-        ' A run-time error skips only the failing statement and execution carries on with the next
-        ' one, so no error from this method reaches the caller. Later steps may then run with
-        ' values left unset by the failed one.
-        On Error Resume Next
+        ' A run-time error in any step is logged and ends the method, so no error from this method
+        ' reaches the caller and later steps do not run.
+        On Error GoTo falhaISO
         Dim temp As Boolean = True
         Dim src As String
         Dim myString As String
@@ -478,6 +477,13 @@ Partial Public Class Form1
                 End If
 
             End If
+        End If
+        Exit Sub
+falhaISO:
+        If language = "english" Then
+            DelegateRelatorio("(ERROR) " & Err.Description, False)
+        Else
+            DelegateRelatorio("(ERRO) " & Err.Description, False)
         End If
 
     End Sub
