@@ -104,10 +104,10 @@ Partial Public Class Form1
             template = Replace(template, "#AJUSTAR#", "0")
         End If
 
-        ' This is the same three-part test as the bitrate step. When it holds, the job bitrate
-        ' text is written as typed, not the scaled value.
+        ' This is the same three-part test as the bitrate step. When it holds, the scaled job
+        ' bitrate computed there is written.
         If jobsList.Items.Count > 0 And JuntarJobs.Checked = True And Not txtBitrateJobs.Text = "" Then
-            template = Replace(template, "#BITRATE#", txtBitrateJobs.Text)
+            template = Replace(template, "#BITRATE#", bitrate)
         Else
             template = Replace(template, "#BITRATE#", bitrate)
         End If
