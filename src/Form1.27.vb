@@ -104,10 +104,9 @@ Partial Public Class Form1
         Else
             ECL_Texto = Replace(ECL_Texto, "#AJUSTAR#", "0")
         End If
-        ' With a joined job list the typed value is written unscaled; otherwise the scaled bitrate
-        ' from above is written.
+        ' The scaled bitrate from above is written, with or without a joined job list.
         If jobsList.Items.Count > 0 And JuntarJobs.Checked = True And txtBitrateJobs.Text <> "" Then
-            ECL_Texto = Replace(ECL_Texto, "#BITRATE#", txtBitrateJobs.Text)
+            ECL_Texto = Replace(ECL_Texto, "#BITRATE#", bitrate)
         Else
             ECL_Texto = Replace(ECL_Texto, "#BITRATE#", bitrate)
         End If
@@ -705,9 +704,9 @@ Partial Public Class Form1
         Try
             ' ISO-8859-1 holds the Portuguese message text. Characters outside it, in paths or
             ' names, are written as "?".
-            Dim outScript As New StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
-            outScript.Write(scriptFile)
-            outScript.Close()
+            Using outScript As New StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
+                outScript.Write(scriptFile)
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, _
