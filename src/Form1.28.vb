@@ -696,14 +696,15 @@ Partial Public Class Form1
 
         Try
             ' ISO-8859-1 cannot hold every character, so paths outside Latin-1 are written with
-            ' replacement characters. A failure is only shown to the user, and the template is
-            ' still written next.
+            ' replacement characters. A failure is shown to the user, and no template is
+            ' written.
             Dim objWriter As New System.IO.StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
             objWriter.Write(avs_script)
             objWriter.Close()
 
         Catch ex As System.Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         Try
