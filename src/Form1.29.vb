@@ -707,13 +707,14 @@ Partial Public Class Form1
         ' If the write fails, the error is only shown and the method goes on to write
         ' template.ecl. In that case the template points at a script.avs that was not updated.
         ' Characters outside Latin-1 in paths or messages are written as replacement characters.
-        Dim myStream As StreamWriter
+        Dim myStream As StreamWriter = Nothing
         Try
             myStream = New StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
             myStream.Write(myTemp)
-            myStream.Close()
         Catch objError As Exception
             MessageBox.Show(objError.Message(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If myStream IsNot Nothing Then myStream.Close()
         End Try
 
         ' generate the files section
@@ -727,15 +728,16 @@ Partial Public Class Form1
 
         cclString = Replace(cclString, "#FILES#", addfiles)
 
-        Dim myStream2 As StreamWriter
+        Dim myStream2 As StreamWriter = Nothing
         Try
             myStream2 = New StreamWriter(WorkingPath & "template.ecl", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
             ' Trim removes only the leading and trailing whitespace of the whole template,
             ' including the blank line after the files section when that ends the text.
             myStream2.Write(Trim(cclString))
-            myStream2.Close()
         Catch objError As Exception
             MessageBox.Show(objError.Message(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If myStream2 IsNot Nothing Then myStream2.Close()
         End Try
 
     End Sub
