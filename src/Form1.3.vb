@@ -68,6 +68,8 @@ Partial Public Class Form1
                     ' The text is converted to an Integer implicitly, so "encoder:2" selects the
                     ' third item. A saved -1 clears the selection.
                     Encoder.SelectedIndex = arr(1)
+                Case "metodo"
+                    metodoEncoding.SelectedIndex = arr(1)
                 Case "regiao"
                     regiaoOutput.SelectedIndex = arr(1)
                 Case "pass"
@@ -242,6 +244,8 @@ Partial Public Class Form1
 
         sr.Close()
         read.Close()
+        sr = Nothing
+        read = Nothing
 
         ' The burned-in subtitle box and colour controls follow the loaded checkbox here, so they
         ' match it whether or not the file set it.
@@ -275,6 +279,8 @@ Partial Public Class Form1
 
 ' Every failure path ends here with False.
 failure:
+        If IsNothing(sr) = False Then sr.Close()
+        If IsNothing(read) = False Then read.Close()
         If language = "english" Then
             StatusBar1.Panels(1).Text = "(Lisbon - 2006) Paulo Serrano"
         Else
@@ -425,14 +431,14 @@ failure:
             ' already exited is left alone.
             If IsNothing(myProcess) = False Then
                 If myProcess.HasExited = False Then myProcess.Kill()
-                If myProcess.HasExited = False Then myProcess.Dispose()
-                If myProcess.HasExited = False Then myProcess.Close()
+                myProcess.Close()
+                myProcess.Dispose()
             End If
 
             If IsNothing(myProcess2) = False Then
                 If myProcess2.HasExited = False Then myProcess2.Kill()
-                If myProcess2.HasExited = False Then myProcess2.Dispose()
-                If myProcess2.HasExited = False Then myProcess2.Close()
+                myProcess2.Close()
+                myProcess2.Dispose()
             End If
 
 
