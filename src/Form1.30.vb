@@ -422,9 +422,10 @@ Partial Public Class Form1
         ' Errors only show a message box, and the caller is not told. ISO-8859-1 cannot hold every
         ' character a path may contain.
         Try
-            Dim SW As StreamWriter = New StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
-            SW.Write(txt)
-            SW.Close()
+            Using SW As StreamWriter = New StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
+                SW.Write(txt)
+                SW.Close()
+            End Using
 
         Catch e As Exception
             MessageBox.Show(e.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
