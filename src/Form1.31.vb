@@ -715,6 +715,7 @@ L0:
         msDelay = CLng(testeOffset / 1152 * audioDelay)
 
 L0:
+        If fs IsNot Nothing Then fs.Close()
         Return msDelay.ToString()
     End Function
 
