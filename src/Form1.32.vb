@@ -23,10 +23,9 @@ Partial Public Class Form1
         dergeno.CurrentStream = 0
 
         Dim duracao As String
-        ' The Double becomes text in the current culture, so only a comma decimal separator is
-        ' removed: 5400.123456 gives "5400123456" under a comma culture but keeps its dot
-        ' otherwise.
-        duracao = Replace(Math.Round(dergeno.StreamLength, 6), ",", "")
+        ' The Double becomes text in the current culture, and either decimal separator is
+        ' removed: 5400.123456 gives "5400123456".
+        duracao = Replace(Replace(CStr(Math.Round(dergeno.StreamLength, 6)), ",", ""), ".", "")
 
         ' Falls back to the play time parsed by GetOtherMedia, which is divided by 1000 and
         ' stripped of both separators, so "5400123" becomes 5400.123 and then "5400123".
@@ -51,7 +50,7 @@ Partial Public Class Form1
 
     'configure vso, writing the registry values
     Private Sub VSOConfig()
-        Dim VsoRegistry As Microsoft.Win32.RegistryKey
+        Dim VsoRegistry As Microsoft.Win32.RegistryKey = Nothing
 
         Dim min_qp, valordvd, aspectRatio As Integer, userTime As Long
 
@@ -65,17 +64,18 @@ Partial Public Class Form1
         ' raises out of the sub. The value is written as a decimal string, not a DWord.
         userTime = CInt(userTempo.Items.Item(userTempo.SelectedIndex)) * 60000 'convert minuts to ms
 
-        ' A missing key makes OpenSubKey return Nothing and the next call throw. The empty Catch
-        ' hides it, and values already written stay written.
+        ' A missing key makes OpenSubKey return Nothing and the next call throw. The Catch
+        ' shows it, and values already written stay written.
         Try
 
-            VsoRegistry = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True).OpenSubKey("VSO", True).OpenSubKey("ConvertXToDVD", True)
+            VsoRegistry = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\VSO\ConvertXToDVD", True)
             VsoRegistry.SetValue("Dvd_Folder", WorkingPath & "DVD", Microsoft.Win32.RegistryValueKind.String) '<==This Defines the DVD and ISO location
             ' aspectRatio is still 0 here, so both window flags are written as 0.
             VsoRegistry.SetValue("Dkp_Preview_Visible", aspectRatio, Microsoft.Win32.RegistryValueKind.DWord)
             VsoRegistry.SetValue("Main_Maximized", aspectRatio, Microsoft.Win32.RegistryValueKind.DWord) 'don't maximize the window
 
-            VsoRegistry = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True).OpenSubKey("VSO", True).OpenSubKey("ConvertXToDVD", True).OpenSubKey("settings", True)
+            VsoRegistry.Close()
+            VsoRegistry = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\VSO\ConvertXToDVD\settings", True)
             VsoRegistry.SetValue("Enc_video_qmin", min_qp, Microsoft.Win32.RegistryValueKind.DWord) 'min qp
             VsoRegistry.SetValue("Gen_Workingfolder", WorkingPath, Microsoft.Win32.RegistryValueKind.String) '<==This Defines the Working Directory!
             ' Index 0 forces PAL; every other index forces NTSC.
@@ -138,6 +138,9 @@ Partial Public Class Form1
 
             VsoRegistry.SetValue("Gen_CheckForUpdate", "FALSE", Microsoft.Win32.RegistryValueKind.String)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If VsoRegistry IsNot Nothing Then VsoRegistry.Close()
         End Try
 
     End Sub
@@ -196,8 +199,8 @@ other:
 
     'check if the subtitle file doesn't have corrupted data
     Private Function legendaFormatoValido(ByVal leg As String, ByVal formato As String) As Boolean
-        ' A read error jumps to the end and returns True, as does a format other than ".SRT" or
-        ' ".SUB". The format must be upper case with its dot.
+        ' A read error jumps to the end and returns False; a format other than ".SRT" or
+        ' ".SUB" returns True. The format must be upper case with its dot.
         On Error GoTo labela
         Dim readerSrt As New StreamReader(leg, System.Text.Encoding.GetEncoding("iso-8859-1"))
 
@@ -222,8 +225,10 @@ other:
                 Return True
             End If
         End If
-labela:
         Return True
+labela:
+        If readerSrt IsNot Nothing Then readerSrt.Close()
+        Return False
     End Function
 
     Private Sub prepareEclCCE()
@@ -377,17 +382,18 @@ labela:
         End If
 
         Try
-            ' If this read fails, legenda.Text keeps its earlier content, and that content is what
-            ' gets written below.
+            ' If this read fails, legenda.Text is cleared, so no earlier content gets written
+            ' below.
             Dim readerSrt As New StreamReader(SubFiles(0), System.Text.Encoding.GetEncoding("iso-8859-1"))
             legenda.Text = readerSrt.ReadToEnd
             readerSrt.Close()
         Catch ex As Exception
+            legenda.Text = ""
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
         End Try
 
         'create a srt file
-        Dim sw As New StreamWriter(file, False, System.Text.Encoding.GetEncoding("iso-8859-1"))
+        Dim sw As New StreamWriter(WorkingPath & "legendas.srt", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
         Try
             sw.Write(legenda.Text)
         Catch ex As Exception
@@ -439,14 +445,14 @@ labela:
             myProcess.Start()
 
             ' Without wait, ReadToEnd still blocks until the process closes its output.
-            If wait = True Then
-                myProcess.WaitForExit()
-            End If
-
             'Get the output stream
             myStreamReader = myProcess.StandardOutput
             'Read the standard output of the spawned process.
             processConsole = myStreamReader.ReadToEnd()
+
+            If wait = True Then
+                myProcess.WaitForExit()
+            End If
             myProcess.Dispose()
             myProcess.Close()
         Catch e As System.ComponentModel.Win32Exception
