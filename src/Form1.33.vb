@@ -450,7 +450,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
 			If otherThanAVI And VideoGen.tipo = "MKV" Then
 
 				If sourceAC3 Then
-					audioBitrate = 768
+					audioBitrate = 640
 					dropABit.SelectedIndex = dropABit.FindStringExact("640")
 				Else
 					If sourceDTS Then
