@@ -334,6 +334,7 @@ Partial Public Class Form1
                 Me.joinQLabel.Enabled = False
                 Me.JoinQFactor.Enabled = False
                 Me.fazerMultiplex.Enabled = False
+                Me.DVDAuthoring.Enabled = False
                 Me.gEspecial.Enabled = False
                 Me.Button18.Enabled = False
                 Me.series.Enabled = False
