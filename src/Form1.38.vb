@@ -103,7 +103,7 @@ errH:
 
     Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button21.Click
         On Error Resume Next
-        Dim index As Integer
+        Dim index As Integer = -1
         ' TreeView1 and ListBox1 are removed at the same index, so both lists must always hold the
         ' same files in the same order.
         index = TreeView1.SelectedNode.Index()
