@@ -113,7 +113,7 @@ Partial Public Class Form1
     Private Sub jobsList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles jobsList.DoubleClick
         ' mostrar job
 
-        On Error Resume Next
+        On Error GoTo erroJob
 
         ' An empty list or no selection (SelectedIndex of -1) leaves the form as it is.
         If jobsList.Items.Count <= 0 Then Return
@@ -152,6 +152,16 @@ Partial Public Class Form1
 
         ' Lets pending repaints run so the rebuilt trees show at once.
         Application.DoEvents()
+        Exit Sub
+
+erroJob:
+        TabProgramMain.Enabled = True
+        Cursor.Current = Cursors.Default
+        If language = "english" Then
+            MessageBox.Show("The job could not be loaded: " & Err.Description)
+        Else
+            MessageBox.Show("Não foi possível carregar o job: " & Err.Description)
+        End If
 
     End Sub
 
