@@ -508,9 +508,9 @@ Partial Public Class Form1
 
                 strInstallCommand = strInstallCommand.Substring(0, strInstallCommand.Length - 2) & strFileName
 
-                ' Wait True with Timeout -1 blocks until the process ends, and Shell then returns
-                ' its exit code.
-                blnOK = (Shell(strInstallCommand, AppWinStyle.Hide, True, -1) = 0)
+                ' The command runs hidden and blocks until the process ends; its exit code is
+                ' then compared with 0.
+                blnOK = (esperarComando(strInstallCommand) = 0)
 
             End If
 
@@ -518,6 +518,34 @@ Partial Public Class Form1
 
         Return blnOK
 
+    End Function
+
+    Private Function esperarComando(ByVal linhaComando As String) As Integer
+        Dim programa As String = linhaComando
+        Dim argumentos As String = ""
+        Dim corte As Integer
+
+        If linhaComando.StartsWith(Chr(34)) Then
+            corte = linhaComando.IndexOf(Chr(34), 1)
+            If corte > 0 Then
+                programa = linhaComando.Substring(1, corte - 1)
+                argumentos = linhaComando.Substring(corte + 1).Trim
+            End If
+        Else
+            corte = linhaComando.IndexOf(" "c)
+            If corte > 0 Then
+                programa = linhaComando.Substring(0, corte)
+                argumentos = linhaComando.Substring(corte + 1).Trim
+            End If
+        End If
+
+        Dim info As New System.Diagnostics.ProcessStartInfo(programa, argumentos)
+        info.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden
+
+        Using proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(info)
+            proc.WaitForExit()
+            Return proc.ExitCode
+        End Using
     End Function
 
     Private Sub regFFDSHOW()
