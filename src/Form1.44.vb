@@ -269,8 +269,9 @@ Partial Public Class Form1
     Private Sub Button13_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDefs.Click
         ' Me and the current menu settings are handed to the dialog. ShowDialog blocks until it
         ' closes, so nothing after this line runs while templates are being edited.
-        Dim t As New JTemplates(language, Me, jobsMenuDefs)
-        t.ShowDialog()
+        Using t As New JTemplates(language, Me, jobsMenuDefs)
+            t.ShowDialog()
+        End Using
     End Sub
 
     Private Sub jobsMenu_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles jobsMenu.CheckedChanged
