@@ -184,8 +184,8 @@ Partial Public Class Form1
 
             Me.ListBox1.Items.RemoveAt(Me.ListBox1.Items.Count - 1)
             ' Jumping ahead skips chapters, tree, upmix and bitrate for the rejected file. The
-            ' subtitle search and matrix defaults below still run.
-            GoTo verificarLegenda
+            ' subtitle search and matrix defaults below are skipped as well.
+            GoTo fimAdicionar
          End If
       Else
          'ListBox1 has only one file = TMP has first file....or restart !!!!
@@ -236,10 +236,10 @@ Partial Public Class Form1
 verificarLegenda:
       '###VERIFICA SE HÁ FICHEIRO LEGENDA###
 
-      ficheiroLegenda = Path.GetFileNameWithoutExtension(Me.OpenFileDialog1.FileName()) & ".srt"
-      ' GetFileNameWithoutExtension drops the folder, so File.Exists looks in the process's
-      ' current directory. A .srt is taken in preference to a .sub.
-      legendaSUB = Path.GetFileNameWithoutExtension(Me.OpenFileDialog1.FileName()) & ".sub"
+      ficheiroLegenda = Path.ChangeExtension(Me.OpenFileDialog1.FileName(), ".srt")
+      ' ChangeExtension keeps the folder, so File.Exists looks next to the video. A .srt is
+      ' taken in preference to a .sub.
+      legendaSUB = Path.ChangeExtension(Me.OpenFileDialog1.FileName(), ".sub")
 
       If File.Exists(ficheiroLegenda) = True Then
          adicionarLegenda(Path.GetFullPath(ficheiroLegenda))
@@ -264,6 +264,7 @@ verificarLegenda:
             End If
          End If
       End If
+fimAdicionar:
       Application.DoEvents()
       Me.Button1.Enabled = True
       Me.Button21.Enabled = True
@@ -279,9 +280,9 @@ verificarLegenda:
          Me.ListBox2.Items.Add(legenda)
       Else
          If language = "english" Then
-            MessageBox.Show("Subtitle not in format " & UCase(System.IO.Path.GetExtension(Me.OpenFileDialog1.FileName())), "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
+            MessageBox.Show("Subtitle not in format " & UCase(System.IO.Path.GetExtension(legenda)), "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
          Else
-            MessageBox.Show("A legenda foi adulterada, não está no formato " & UCase(System.IO.Path.GetExtension(Me.OpenFileDialog1.FileName())), "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
+            MessageBox.Show("A legenda foi adulterada, não está no formato " & UCase(System.IO.Path.GetExtension(legenda)), "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
          End If
 
          ' An invalid subtitle is neither listed nor added to the subtitle tree.
@@ -343,7 +344,13 @@ verificarLegenda:
       Dim SelectedFont As New System.Drawing.FontFamily(StringSelected)
       sysFont = New System.Drawing.Font(SelectedFont, 10, FontStyle.Regular)
       Me.ficheiroFonte.Text = "System Font : " & fontFile()
+      Dim fonteAnterior As System.Drawing.Font = Me.exemploFonte.Font
       Me.exemploFonte.Font = New System.Drawing.Font(sysFont, FontStyle.Regular)
+      sysFont.Dispose()
+      SelectedFont.Dispose()
+      If Me.exemploFonte.Font IsNot fonteAnterior AndAlso fonteAnterior IsNot Me.exemploFonte.Parent.Font Then
+         fonteAnterior.Dispose()
+      End If
 
    End Sub
 
@@ -379,11 +386,12 @@ naoTemNumeros:
          fontRegistryLocation = "SOFTWARE\Microsoft\Windows\CurrentVersion\Fonts"
       End If
 
-      ' This always opens the "Windows NT" path, whatever fontRegistryLocation holds.
-      Dim registoFonts As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software").OpenSubKey("Microsoft").OpenSubKey("Windows NT").OpenSubKey("CurrentVersion").OpenSubKey("Fonts")
+      ' This opens the path held in fontRegistryLocation.
+      Dim registoFonts As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(fontRegistryLocation)
       ' The value name is the family plus " (TrueType)", e.g. "Arial (TrueType)". Families
       ' registered under another suffix return "Invalid".
       Dim ficheiro As String = CStr(registoFonts.GetValue(CStr(Me.fonteLegendas.Items.Item(Me.fonteLegendas.SelectedIndex) & " (TrueType)")))
+      registoFonts.Close()
       If ficheiro <> "" Then
          Return ficheiro
       Else
@@ -392,6 +400,7 @@ naoTemNumeros:
 
 ' A missing key or no selected family (index -1) also ends here.
 noFonts:
+      If registoFonts IsNot Nothing Then registoFonts.Close()
       Return "Invalid"
 
    End Function
