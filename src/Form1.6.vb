@@ -117,10 +117,11 @@ Partial Public Class Form1
             End If
             IsOpened = True
             Dim sourcefile As String = openDialog.FileName
+            Err.Clear()
             dur = getFrames(sourcefile)
             fps = CStr(frameRate)
             tamHn = CStr(movieWidth) & "x" & CStr(movieHeight)
-            If ((fps = "0" Or fps = "#Error#") And UCase(Microsoft.VisualBasic.Strings.Right(openDialog.FileName, 4)) = ".AVI") Then
+            If ((fps = "0" Or fps = "#Error#" Or Err.Number <> 0) And UCase(Microsoft.VisualBasic.Strings.Right(openDialog.FileName, 4)) = ".AVI") Then
                 If language = "english" Then
                     showPopup("ERROR : Bad video filename or format", True)
                 Else
@@ -145,7 +146,18 @@ Partial Public Class Form1
                 Encoder.Enabled = False
             End If
             If UCase(Microsoft.VisualBasic.Strings.Right(openDialog.FileName, 4)) <> ".AVI" Then
+                Err.Clear()
                 GetOtherMedia(openDialog.FileName)
+                If Err.Number <> 0 Then
+                    If language = "english" Then
+                        showPopup("ERROR : Bad video filename or format", True)
+                    Else
+                        showPopup("ERRO : Nome do ficheiro ou formato inválido", True)
+                    End If
+                    Button1.Enabled = True
+                    Button21.Enabled = True
+                    Exit Sub
+                End If
             End If
             ' badResolution is only ever set here, never cleared. One mismatching file marks the
             ' whole list.
