@@ -21,6 +21,7 @@ Partial Public Class Form1
         Dim framerate As String = ""
         Dim lenVideo As String = ""
         Dim aux As String = ""
+        Dim noAdicionado As Boolean = False
 
         ' Only a channel value of "6ch" is labelled 5.1. Any other AC3 channel value is shown as
         ' 2.0.
@@ -78,6 +79,7 @@ Partial Public Class Form1
         ' Every later line finds this file's node as the last top-level node, GetNodeCount(False)
         ' - 1, so nothing else may be added to TreeView1 until this sub returns.
         TreeView1.Nodes.Add("", filme, 0)
+        noAdicionado = True
         ' SelectedImageIndex is set equal to the image index so the icon doesn't change when the
         ' node is selected.
         TreeView1.Nodes(TreeView1.GetNodeCount(False) - 1).SelectedImageIndex = 0
@@ -205,6 +207,9 @@ Partial Public Class Form1
         Exit Sub
         'nao tirar esta sub
 FIM:
+        If noAdicionado Then
+            TreeView1.Nodes.RemoveAt(TreeView1.GetNodeCount(False) - 1)
+        End If
         TreeView1.Nodes.Add(filme)
 
     End Sub
@@ -374,7 +379,7 @@ FIM:
     End Sub
 
     ''' <summary>
-    ''' Removes the selected subtitle. The selected node's Index is used as the position in both
+    ''' Removes the selected subtitle. The subtitle node's Index is used as the position in both
     ''' TreeView2 and ListBox2, so the two must stay in step.
     ''' </summary>
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -383,6 +388,9 @@ FIM:
             Exit Sub
         End If
         Dim index As Integer = TreeView2.SelectedNode.Index
+        If TreeView2.SelectedNode.Parent IsNot Nothing Then
+            index = TreeView2.SelectedNode.Parent.Index
+        End If
 
         If TreeView2.GetNodeCount(False) = 0 Or index < 0 Then
             Exit Sub
