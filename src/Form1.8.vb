@@ -98,27 +98,25 @@ Err_Handler:
         ' Any failure stops the remaining registry writes and is ignored.
         Try
             'VirtualDub
-            Registro = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True).
-                                CreateSubKey("Freeware").
-                                CreateSubKey("VirtualDub")
+            Registro = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Freeware\VirtualDub")
             Registro.SetValue("SeenDivXWarning", valor)
             Registro.SetValue("SeenExperimental 1.6.12", valor)
             Registro.SetValue("SeenWelcome", valor)
             Registro.SetValue("VirtualDub", valor)
+            Registro.Close()
 
             'VirtualDubMod
-            Registro = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True).
-                                CreateSubKey("Freeware").
-                                CreateSubKey("VirtualDubMod")
+            Registro = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Freeware\VirtualDubMod")
             Registro.SetValue("SeenDivXWarning", valor)
             Registro.SetValue("SeenMatroskaDeprecated 1.5.10.2", valor)
             Registro.SetValue("SeenWelcome", valor)
             Registro.SetValue("VirtualDub", valor)
+            Registro.Close()
 
             'ImgBurn
-            Registro = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True).
-                                CreateSubKey("ImgBurn")
+            Registro = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\ImgBurn")
             Registro.SetValue("EVENTS_CheckForProgramUpdate", valor2)
+            Registro.Close()
 
         Catch ex As Exception
 
@@ -465,7 +463,8 @@ Err_Handler:
         ' Padding starts at the index after the last real file and stops at index 8, with no comma
         ' after the ninth entry.
         For i As Integer = UBound(duracoes) + 1 To 8
-            temp = temp & items(0) & ":" & items(1) & ":" & formataTempo(CStr(startTempo))
+            timeAux = New TimeSpan(CInt(items(0)), CInt(items(1)), startTempo)
+            temp = temp & formataTempo(timeAux.Hours.ToString) & ":" & formataTempo(timeAux.Minutes.ToString) & ":" & formataTempo(timeAux.Seconds.ToString)
             If i <> 8 Then
                 temp = temp & ","
             Else
@@ -576,7 +575,7 @@ Err_Handler:
             End If
 
             ' gerar avi
-            temp_avi = WorkingPath & "conversion.avi"
+            temp_avi = WorkingPath & "conversion" & If(i = 0, "", CStr(i)) & ".avi"
             ' Paths inside the VirtualDub job script are written with doubled backslashes, because
             ' its string literals treat the backslash as an escape.
             inutil = Replace(temp_avi, "\", "\\")
@@ -651,7 +650,7 @@ Err_Handler:
             End If
 
             ' gerar avi
-            temp_avi = WorkingPath & "conversion.avi"
+            temp_avi = WorkingPath & "conversion" & If(i = 0, "", CStr(i)) & ".avi"
             inutil = Replace(temp_avi, "\", "\\")
 
             ' copiar template para pasta de trabalho
@@ -675,7 +674,7 @@ Err_Handler:
             ' takes the escaped script path and #TARGET# takes the output file.
             vdubjobs = Replace(vdubjobs, "#AUDIO#", "1") ' só pode ser AUDIO = 1 1.MPA
             vdubjobs = Replace(vdubjobs, "#SOURCE#", res)
-            vdubjobs = Replace(vdubjobs, "#TARGET#", temp_avi)
+            vdubjobs = Replace(vdubjobs, "#TARGET#", inutil)
 
             Dim sw2 As New StreamWriter(WorkingPath & "vdub.jobs")
             Try
