@@ -58,9 +58,9 @@ Partial Public Class Form1
 
             End If
 
-            ' Every item is converted to the same WorkingPath\conversion.avi, so each pass
-            ' overwrites the previous item's output.
-            DestFile = WorkingPath & "conversion.avi"
+            ' Each item is converted to its own WorkingPath\conversionN.avi, numbered by its
+            ' position in the list.
+            DestFile = WorkingPath & "conversion" & t & ".avi"
 
             ' Backslashes are doubled because the job script reads string literals with backslash
             ' escapes.
@@ -415,7 +415,7 @@ Partial Public Class Form1
 
         If a = "" Then a = """" & WorkingPath & "audio_joined.ac3"""
 
-        s = " -core( -input " & GetDosPath(WorkingPath & "segments.lst") & " -prefix " & WorkingPath & "audio_joined.ac3 -type ac3 -join )"
+        s = " -core( -input " & GetDosPath(WorkingPath & "segments.lst") & " -prefix " & a & " -type ac3 -join )"
 
         Dim TEMPPPP As String
 
