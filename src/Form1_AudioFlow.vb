@@ -48,7 +48,7 @@ Partial Public Class Form1
 
         'tentar extrair o audio com AVI2WAV
         processo.programa = """" & startupfolder & "avi2wav\AVI2WAVCMD.exe" & """"
-        processo.args = aviPath & " " & WorkingPath & "audio.wav" 'args
+        processo.args = """" & aviPath & """ """ & WorkingPath & "audio.wav""" 'args
         processo.hide = True 'esconder
         AudioProcess(processo) 'executar procedimento AUDIO
 
