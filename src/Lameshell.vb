@@ -85,6 +85,7 @@ Public Class LameShell
 
             End With
             _lameProcess.Start()
+            _lameProcess.BeginErrorReadLine()
 
             ' PriorityClass throws on an exited process. Values outside 0 to 4 keep the default
             ' priority.
