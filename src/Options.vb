@@ -202,6 +202,10 @@ Public Class Options
         Dim resultado As Integer
         Dim ShortPath As String = Space(tamanho)
         resultado = GetShortPathName(LongPath, ShortPath, tamanho)
+        If resultado > tamanho Then
+            tamanho = resultado
+            ShortPath = Space(tamanho)
+        End If
         resultado = GetShortPathName(LongPath, ShortPath, tamanho)
         ' resultado is the number of characters written, so Left drops the null and the space
         ' padding.
@@ -585,10 +589,10 @@ ErrorHandler:
                 If VideoGen.tipo = "AVI" Then
                     If opcoesDVD.widescreen < 0 Then
                         ' Fullscreen stretches to 720 by the region height, with no borders added.
-                        filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")"
+                        filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")" & vbCrLf
                     Else
                         filtro &= "DivXResize(Width, Height, 0, " & ControlChars.Quote & "Lanczos4Resize" & ControlChars.Quote & ", WIDESCREEN)" & vbCrLf
-                        filtro &= "DivXBorders(Height, OVERSCAN)"
+                        filtro &= "DivXBorders(Height, OVERSCAN)" & vbCrLf
                     End If
                 Else
                     ' On non-AVI input the resize runs inside Try, so a source or resize failure
@@ -682,10 +686,10 @@ ErrorHandler:
                 End If
                 If VideoGen.tipo = "AVI" Then
                     If opcoesDVD.widescreen < 0 Then
-                        filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")"
+                        filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")" & vbCrLf
                     Else
                         filtro &= "DivXResize(Width, Height, 0, " & ControlChars.Quote & "Lanczos4Resize" & ControlChars.Quote & ", WIDESCREEN)" & vbCrLf
-                        filtro &= "DivXBorders(Height, OVERSCAN)"
+                        filtro &= "DivXBorders(Height, OVERSCAN)" & vbCrLf
                     End If
                 Else
                     filtro &= "Try { " & vbCrLf
@@ -773,10 +777,10 @@ ErrorHandler:
                 filtro &= "Blockbuster(method=" & ControlChars.Quote & "noise" & ControlChars.Quote & ",detail_min=1,detail_max=10,variance=0.3,seed=2)" & vbCrLf
                 If VideoGen.tipo = "AVI" Then
                     If opcoesDVD.widescreen < 0 Then
-                        filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")"
+                        filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")" & vbCrLf
                     Else
                         filtro &= "DivXResize(Width, Height, 0, " & ControlChars.Quote & "Lanczos4Resize" & ControlChars.Quote & ", WIDESCREEN)" & vbCrLf
-                        filtro &= "DivXBorders(Height, OVERSCAN)"
+                        filtro &= "DivXBorders(Height, OVERSCAN)" & vbCrLf
                     End If
                 Else
                     filtro &= "Try { " & vbCrLf
@@ -858,10 +862,10 @@ ErrorHandler:
             End If
             If VideoGen.tipo = "AVI" Then
                 If opcoesDVD.widescreen < 0 Then
-                    filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")"
+                    filtro &= "Lanczos4Resize(720," & opcoesDVD.height.ToString & ")" & vbCrLf
                 Else
                     filtro &= "DivXResize(Width, Height, 0, " & ControlChars.Quote & "Lanczos4Resize" & ControlChars.Quote & ", WIDESCREEN)" & vbCrLf
-                    filtro &= "DivXBorders(Height, OVERSCAN)"
+                    filtro &= "DivXBorders(Height, OVERSCAN)" & vbCrLf
                 End If
             Else
                 filtro &= "Try { " & vbCrLf
