@@ -141,18 +141,18 @@ Public Class SubsClass
         Next
 
         For linhas As Integer = 0 To UBound(SubFiles(0).old_text)
-            ' Offset is the last all-numeric line of the first file. A subtitle text line that is
-            ' only a number also counts.
-            If IsNumeric(Trim(SubFiles(0).old_text(linhas))) Then Offset = Trim(SubFiles(0).old_text(linhas))
+            ' Offset is the last all-numeric line of the first file that is followed by a timing
+            ' line.
+            If IsNumeric(Trim(SubFiles(0).old_text(linhas))) AndAlso linhas < UBound(SubFiles(0).old_text) AndAlso InStr(SubFiles(0).old_text(linhas + 1), "-->") > 0 Then Offset = Trim(SubFiles(0).old_text(linhas))
             texto1 = texto1 & SubFiles(0).old_text(linhas) & vbNewLine
         Next
         ' If the first file ends at cue 412, the second file starts at 413.
         contador = Offset + 1
 
         For linhas As Integer = 0 To UBound(SubFiles(1).new_text)
-            ' Every all-numeric line in the second file is renumbered, including text that is only
-            ' a number.
-            If IsNumeric(Trim(SubFiles(1).new_text(linhas))) Then
+            ' Every all-numeric line in the second file that is followed by a timing line is
+            ' renumbered.
+            If IsNumeric(Trim(SubFiles(1).new_text(linhas))) AndAlso linhas < UBound(SubFiles(1).new_text) AndAlso InStr(SubFiles(1).new_text(linhas + 1), "-->") > 0 Then
                 SubFiles(1).new_text(linhas) = contador
                 contador = contador + 1
             End If
@@ -211,8 +211,8 @@ Public Class SubsClass
         Dim subFile As System.IO.StreamReader
         For f As Integer = 0 To UBound(Files)
             subFile = New System.IO.StreamReader(Files(f), System.Text.Encoding.GetEncoding(language))
-            ' Lines are split on CRLF only, so LF-only files become a single element.
-            SubFiles(f).old_text = Split(subFile.ReadToEnd(), vbNewLine)
+            ' Lines are split on CRLF or LF.
+            SubFiles(f).old_text = Split(Replace(subFile.ReadToEnd(), vbCrLf, vbLf), vbLf)
 
             subFile.Close()
             subFile = Nothing
@@ -246,7 +246,8 @@ Public Class SubsClass
             sS = Nothing
             dic = Split(texto, vbNewLine)
         Catch ex As Exception
-            ' On failure, dic keeps its previous value.
+            ' On failure, dic keeps its previous value, or is empty if none was loaded.
+            If dic Is Nothing Then dic = New String() {}
             MessageBox.Show(ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
     End Sub
