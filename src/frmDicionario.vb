@@ -80,8 +80,11 @@ Public Class frmDicionario
             End With
 
             objWriter = New System.IO.StreamWriter(Me.startupFolder & "custom.dic", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
-            objWriter.Write(dict)
-            objWriter.Close()
+            Try
+                objWriter.Write(dict)
+            Finally
+                objWriter.Close()
+            End Try
         Catch x As Exception
             MessageBox.Show(x.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
