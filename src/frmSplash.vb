@@ -60,6 +60,9 @@ Public Class frmSplash
         yP = 88
 
         e.Graphics.DrawString(titu, fonte, escreva, xP, yP, fmt)
+        fmt.Dispose()
+        escreva.Dispose()
+        fonte.Dispose()
 
         ' Moves 150 px at a time and stops at the last step not left of X, e.g. 1920 down to 720
         ' for X = 610.
@@ -72,6 +75,7 @@ Public Class frmSplash
 
         Dim nFRM As New Form1
         nFRM.ShowDialog()
+        nFRM.Dispose()
 
     End Sub
 
