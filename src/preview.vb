@@ -71,14 +71,14 @@ Public Class Preview
         ' Graph events arrive at this form as WM_GRAPHNOTIFY messages. FormClosed clears this
         ' before the interfaces are released.
         m_IMediaEventEx.SetNotifyWindow(Me.Handle.ToInt32, WM_GRAPHNOTIFY, 0)
-        ' IMediaPosition.Duration is in seconds as a Double, and assigning it to the Integer
-        ' Maximum rounds it. Seeking therefore moves in whole seconds. For example, 95.6 s gives
-        ' Maximum 96.
-        HScrollBar1.Maximum = vScrool.Duration
+        ' IMediaPosition.Duration is in seconds as a Double, and CInt rounds it. Maximum adds
+        ' LargeChange - 1 so the bar can reach the end. Seeking therefore moves in whole seconds.
+        ' For example, 95.6 s gives a last reachable value of 96.
+        HScrollBar1.Maximum = CInt(vScrool.Duration) + HScrollBar1.LargeChange - 1
 
         pVW.AutoShow = -1
         pVW.AutoShow = -1
-        pVW.WindowStyle = WS_CLIPCHILDREN Or WS_CLIPSIBLINGS
+        pVW.WindowStyle = WS_CHILD Or WS_CLIPCHILDREN Or WS_CLIPSIBLINGS
         pVW.Left = 0
         pVW.Width = Me.Width
         pVW.Top = 0
