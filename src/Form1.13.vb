@@ -127,8 +127,8 @@ Partial Public Class Form1
         End If
         If Val(AudioRat) < 44100 Then AudioRat = "44100"
 
-        ' Index 0 retimes the audio to 25 fps. Other indexes retime it to roughly 23.97 fps. The
-        ' tempo ratio is the source rate over the target rate.
+        ' Index 0 retimes the audio to 25 fps. Other indexes retime only 25 fps audio, to 23.976
+        ' fps. The tempo ratio is the source rate over the target rate.
         If regiaoOutput.SelectedIndex = 0 Then
             ' Frame rate is matched by substring, so 29.97 hits "29" and 23.976 hits "23". If no
             ' pattern matches, besweetcur stays empty and an empty BES.BAT is written.
@@ -149,10 +149,10 @@ Partial Public Class Form1
             End If
         Else
             If InStr(fps, "29") <> 0 Then
-                args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -soundtouch( -r 29970 23970 ) -ac3enc( -b " & audioBitrate & " ) "
+                args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -ac3enc( -b " & audioBitrate & " ) "
                 besweetcur = """" & startupfolder & "Besweet\" & "besweet.exe" & """" & args
             ElseIf InStr(fps, "30") <> 0 Then
-                args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -soundtouch( -r 30000 23970 ) -ac3enc( -b " & audioBitrate & " ) "
+                args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -ac3enc( -b " & audioBitrate & " ) "
                 besweetcur = """" & startupfolder & "Besweet\" & "besweet.exe" & """" & args
             ElseIf InStr(fps, "23") <> 0 Then
                 args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -ac3enc( -b " & audioBitrate & " ) "
@@ -200,10 +200,10 @@ Partial Public Class Form1
                 End If
             Else
                 If InStr(fps, "29") <> 0 Then
-                    args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -soundtouch( -r 29970 23970 ) -ac3enc( -2ch ) "
+                    args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -ac3enc( -2ch ) "
                     besweetcur = """" & startupfolder & "Besweet\" & "besweet.exe" & """" & args
                 ElseIf InStr(fps, "30") <> 0 Then
-                    args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -soundtouch( -r 30000 23970 ) -ac3enc( -2ch ) "
+                    args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -ac3enc( -2ch ) "
                     besweetcur = """" & startupfolder & "Besweet\" & "besweet.exe" & """" & args
                 ElseIf InStr(fps, "23") <> 0 Then
                     args = " -core( -input " & audiowav & " -output " & audioac3 & " ) " & par & " -ota( -fs " & AudioRat.ToString() & " ) -ac3enc( -2ch ) "

@@ -133,10 +133,10 @@ Partial Public Class Form1
             End If
         Else
             If InStr(FrameRate, "29") <> 0 Then
-                besweet_args = " -core( -input " & besweet & " -output " & besweet_audio & " ) " & StereoVolume & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r 29970 23970 ) -ac3enc( -b " & audioBitrate & " ) "
+                besweet_args = " -core( -input " & besweet & " -output " & besweet_audio & " ) " & StereoVolume & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -b " & audioBitrate & " ) "
                 besweet_cmd = """" & startupfolder & "Besweet\besweet.exe""" & besweet_args
             ElseIf InStr(FrameRate, "30") <> 0 Then
-                besweet_args = " -core( -input " & besweet & " -output " & besweet_audio & " ) " & StereoVolume & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r 30000 23970 ) -ac3enc( -b " & audioBitrate & " ) "
+                besweet_args = " -core( -input " & besweet & " -output " & besweet_audio & " ) " & StereoVolume & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -b " & audioBitrate & " ) "
                 besweet_cmd = """" & startupfolder & "Besweet\besweet.exe""" & besweet_args
             ElseIf InStr(FrameRate, "23") <> 0 Then
                 ' A 23.x source already matches this target, so only resampling and encoding
