@@ -236,10 +236,10 @@ Partial Public Class Form1
 verificarLegenda:
       '###VERIFICA SE HÁ FICHEIRO LEGENDA###
 
-      ficheiroLegenda = Path.ChangeExtension(Me.OpenFileDialog1.FileName(), ".srt")
+      ficheiroLegenda = Path.ChangeExtension(filme, ".srt")
       ' ChangeExtension keeps the folder, so File.Exists looks next to the video. A .srt is
       ' taken in preference to a .sub.
-      legendaSUB = Path.ChangeExtension(Me.OpenFileDialog1.FileName(), ".sub")
+      legendaSUB = Path.ChangeExtension(filme, ".sub")
 
       If File.Exists(ficheiroLegenda) = True Then
          adicionarLegenda(Path.GetFullPath(ficheiroLegenda))
