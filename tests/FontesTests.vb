@@ -12,9 +12,13 @@ Public Class FontesTests
     <Fact>
     Public Sub UmFilmeNaLinhaDeComandosEntraNaListaNaArvoreENoBitrate()
         For Each filme As String In {Video("filme.avi", Avi), Video("filme.mkv", Mkv)}
+            Dim legenda As String = IO.Path.ChangeExtension(filme, ".srt")
+            IO.File.WriteAllText(legenda, "1" & vbCrLf & "00:00:01,000 --> 00:00:02,000" & vbCrLf & "Olá" & vbCrLf)
             Dim f As AVI2ISO.Form1 = NovoForm1(filme)
             Try
                 Assert.Equal(filme, f.ListBox1.Items(0))
+                ' The subtitle of the same name beside the film comes in with it.
+                Assert.Equal(legenda, f.ListBox2.Items(0))
                 Dim arvore As String = Textos(f.TreeView1.Nodes)
                 Assert.Equal(1, f.TreeView1.Nodes.Count)
                 Assert.Equal(2, f.TreeView1.Nodes(0).Nodes.Count)
@@ -51,6 +55,10 @@ Public Class FontesTests
     Public Sub RemoverOUltimoFilmeLimpaOFormulario()
         Dim f As AVI2ISO.Form1 = NovoForm1(Video("a.avi", Avi, 3, "25"))
         Try
+            ' With no film selected, none is removed.
+            f.TreeView1.SelectedNode = Nothing
+            f.Button21.PerformClick()
+            Assert.Equal(1, f.ListBox1.Items.Count)
             f.TreeView1.SelectedNode = f.TreeView1.Nodes(0)
             f.Button21.PerformClick()
             Processar()

@@ -53,6 +53,7 @@ Public Class JanelasTests
         Dim trabalho As String = PastaNova() & "\"
         Dim f As AVI2ISO.Form1 = NovoForm1()
         f.regiaoOutput.SelectedIndex = 1
+        f.metodoEncoding.SelectedIndex = 1
         f.remItalics.Checked = False
         f.opcoesDVD.denoiser = True
         f.TextBox1.Text = trabalho
@@ -61,6 +62,7 @@ Public Class JanelasTests
         f = NovoForm1()
         Try
             Assert.Equal(1, f.regiaoOutput.SelectedIndex)
+            Assert.Equal(1, f.metodoEncoding.SelectedIndex)
             Assert.False(f.remItalics.Checked)
             Assert.True(f.opcoesDVD.denoiser)
             Assert.Equal(trabalho, f.TextBox1.Text)
