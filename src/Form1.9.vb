@@ -417,13 +417,13 @@ Partial Public Class Form1
 
         s = " -core( -input " & GetDosPath(WorkingPath & "segments.lst") & " -prefix " & a & " -type ac3 -join )"
 
-        Dim TEMPPPP As String
+        Dim comandoBesplit As String
 
-        TEMPPPP = """" & startupfolder & "Besweet\besplit.exe""" & s
+        comandoBesplit = """" & startupfolder & "Besweet\besplit.exe""" & s
 
         Try
             Dim sw As New StreamWriter(WorkingPath & "BES.BAT", False, Encoding.GetEncoding("iso-8859-1"))
-            sw.Write(TEMPPPP)
+            sw.Write(comandoBesplit)
             sw.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
