@@ -96,7 +96,7 @@ Partial Public Class Form1
 
         ' The frame rate is matched as a substring in the order "29", "30", "23", "25". For
         ' example, "29.97" takes the first branch and "23.976" the third. If none matches,
-        ' audacity stays empty.
+        ' comandoBesweet stays empty.
         Dim fps As String = AviInfo.frameRate.ToString()
 
 
@@ -111,7 +111,7 @@ Partial Public Class Form1
         End If
 
         Dim str5 As String
-        Dim audacity As String = ""
+        Dim comandoBesweet As String = ""
 
 
         Dim value As String = ""
@@ -141,18 +141,18 @@ Partial Public Class Form1
             If Not (InStr(fps, "29") = 0) Then
 
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r 29970 25000 ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             ElseIf Not (InStr(fps, "30") = 0) Then
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r 30000 25000 ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             ElseIf Not (InStr(fps, "23") = 0) Then
                 ' Here the ratio sits inside the -ota( ... ) group, so its closing parenthesis
                 ' follows the ratio rather than the sample rate.
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " -r 960 1001 ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             ElseIf Not (InStr(fps, "25") = 0) Then
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             End If
 
         Else
@@ -160,25 +160,25 @@ Partial Public Class Form1
             If Not (InStr(fps, "29") = 0) Then
 
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             ElseIf Not (InStr(fps, "30") = 0) Then
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
 
             ElseIf Not (InStr(fps, "23") = 0) Then
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             ElseIf Not (InStr(fps, "25") = 0) Then
                 ' In other regions only 25 fps input is retimed, by 25000/23976.
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " -r 25000 23976 ) -ac3enc( -b ") & audioBitrate) & " ) "
-                audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             End If
 
         End If
 
         Try
             Dim WriteToFile As StreamWriter = New StreamWriter(WorkingPath & "BES.BAT", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
-            WriteToFile.Write(audacity)
+            WriteToFile.Write(comandoBesweet)
             WriteToFile.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -195,38 +195,38 @@ Partial Public Class Form1
             If regiaoOutput.SelectedIndex = 0 Then
                 If Not (InStr(fps, "29") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r 29970 25000 ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "30") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r 30000 25000 ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "23") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " -r 960 1001 ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "25") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 End If
             Else
                 If Not (InStr(fps, "29") = 0) Then
                     ' The retry's retime ratios for this region match the first pass: only 25 fps
                     ' is converted.
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "30") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "23") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "25") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " -r 25000 23976 ) -ac3enc( -2ch ) "
-                    audacity = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 End If
             End If
 
             Try
                 Dim WriteToFile As StreamWriter = New StreamWriter(WorkingPath & "BES.BAT", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
-                WriteToFile.Write(audacity)
+                WriteToFile.Write(comandoBesweet)
                 WriteToFile.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
