@@ -557,7 +557,7 @@ Err_Handler:
         Dim avisaux As String
         Dim res As String
         Dim script As String
-        Dim inutil As String
+        Dim destinoEscapado As String
         Dim vdubjobs As String
         Dim items() As String
         Dim temp_path As String
@@ -578,7 +578,7 @@ Err_Handler:
             temp_avi = WorkingPath & "conversion" & If(i = 0, "", CStr(i)) & ".avi"
             ' Paths inside the VirtualDub job script are written with doubled backslashes, because
             ' its string literals treat the backslash as an escape.
-            inutil = Replace(temp_avi, "\", "\\")
+            destinoEscapado = Replace(temp_avi, "\", "\\")
 
             ' copiar template para pasta de trabalho
             Dim script_start As String = "LoadPlugin(" & Chr(34) & startupfolder & "DGMpeg\AutoCrop.dll" & Chr(34) & ")" & vbCrLf
@@ -604,7 +604,7 @@ Err_Handler:
             vdubjobs = "VirtualDub.Open(" & Chr(34) & res & Chr(34) & ");" & vbCrLf & _
                         "VirtualDub.video.SetMode(1);" & vbCrLf & _
                         "VirtualDub.video.SetCompression(0x78766964,0,10000,0);" & vbCrLf & _
-                        "VirtualDub.SaveAVI(" & Chr(34) & inutil & Chr(34) & ");" & vbCrLf & _
+                        "VirtualDub.SaveAVI(" & Chr(34) & destinoEscapado & Chr(34) & ");" & vbCrLf & _
                         "VirtualDub.Close();"
 
 
@@ -633,7 +633,7 @@ Err_Handler:
         Dim avisaux As String
         Dim res As String
         Dim script As String
-        Dim inutil As String
+        Dim destinoEscapado As String
         Dim vdubjobs As String
         Dim items() As String
         Dim temp_path As String
@@ -651,7 +651,7 @@ Err_Handler:
 
             ' gerar avi
             temp_avi = WorkingPath & "conversion" & If(i = 0, "", CStr(i)) & ".avi"
-            inutil = Replace(temp_avi, "\", "\\")
+            destinoEscapado = Replace(temp_avi, "\", "\\")
 
             ' copiar template para pasta de trabalho
 
@@ -674,7 +674,7 @@ Err_Handler:
             ' takes the escaped script path and #TARGET# takes the output file.
             vdubjobs = Replace(vdubjobs, "#AUDIO#", "1") ' só pode ser AUDIO = 1 1.MPA
             vdubjobs = Replace(vdubjobs, "#SOURCE#", res)
-            vdubjobs = Replace(vdubjobs, "#TARGET#", inutil)
+            vdubjobs = Replace(vdubjobs, "#TARGET#", destinoEscapado)
 
             Dim sw2 As New StreamWriter(WorkingPath & "vdub.jobs")
             Try
