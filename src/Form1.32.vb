@@ -18,14 +18,14 @@ Partial Public Class Form1
         ' can run.
         On Error Resume Next
 
-        Dim dergeno As New DexterLib.MediaDet
-        dergeno.Filename = GetDosPath(filme)
-        dergeno.CurrentStream = 0
+        Dim detectorMedia As New DexterLib.MediaDet
+        detectorMedia.Filename = GetDosPath(filme)
+        detectorMedia.CurrentStream = 0
 
         Dim duracao As String
         ' The Double becomes text in the current culture, and either decimal separator is
         ' removed: 5400.123456 gives "5400123456".
-        duracao = Replace(Replace(CStr(Math.Round(dergeno.StreamLength, 6)), ",", ""), ".", "")
+        duracao = Replace(Replace(CStr(Math.Round(detectorMedia.StreamLength, 6)), ",", ""), ".", "")
 
         ' Falls back to the play time parsed by GetOtherMedia, which is divided by 1000 and
         ' stripped of both separators, so "5400123" becomes 5400.123 and then "5400123".
@@ -45,7 +45,7 @@ Partial Public Class Form1
         Loop
 
         Return duracao
-        dergeno = Nothing
+        detectorMedia = Nothing
     End Function
 
     'configure vso, writing the registry values
