@@ -102,13 +102,13 @@ Partial Public Class Form1
 
 
                     VideoFilter = VideoFilter + "BilinearResize(720," + CStr(opcoesDVD.height - 120) + ")" + vbNewLine
-                    VideoFilter = VideoFilter + "AddBorders(0,60,0,60)"
+                    VideoFilter = VideoFilter + "AddBorders(0,60,0,60)" + vbNewLine
 
 
 
                 ElseIf Val(VideoGen.Width) > 1000 And DAR > 2.0 Then
                     VideoFilter = VideoFilter + "BilinearResize(720," + CStr(opcoesDVD.height - 120) + ")" + vbNewLine
-                    VideoFilter = VideoFilter + "AddBorders(0,60,0,60)"
+                    VideoFilter = VideoFilter + "AddBorders(0,60,0,60)" + vbNewLine
                 Else
                     If opcoesDVD.widescreen < 0 Then
                         VideoFilter = VideoFilter + "Lanczos4Resize(720," + opcoesDVD.height.ToString + ")" + vbNewLine
