@@ -704,15 +704,16 @@ Partial Public Class Form1
         End If
 
 
-        ' If the write fails, the error is only shown and the method goes on to write
-        ' template.ecl. In that case the template points at a script.avs that was not updated.
-        ' Characters outside Latin-1 in paths or messages are written as replacement characters.
+        ' If the write fails, the error is shown and no template.ecl is written, so none points at
+        ' a script.avs that was not updated. Characters outside Latin-1 in paths or messages are
+        ' written as replacement characters.
         Dim myStream As StreamWriter = Nothing
         Try
             myStream = New StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
             myStream.Write(myTemp)
         Catch objError As Exception
             MessageBox.Show(objError.Message(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         Finally
             If myStream IsNot Nothing Then myStream.Close()
         End Try

@@ -418,9 +418,8 @@ Partial Public Class Form1
         End If
 
 
-        ' Each file has its own Try, so a failed script write still lets the template be written.
-        ' Errors only show a message box, and the caller is not told. ISO-8859-1 cannot hold every
-        ' character a path may contain.
+        ' A failed script write is shown and no template is written. Errors only show a message box,
+        ' and the caller is not told. ISO-8859-1 cannot hold every character a path may contain.
         Try
             Using SW As StreamWriter = New StreamWriter(WorkingPath & "script.avs", False, System.Text.Encoding.GetEncoding("iso-8859-1"))
                 SW.Write(txt)
@@ -429,6 +428,7 @@ Partial Public Class Form1
 
         Catch e As Exception
             MessageBox.Show(e.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         Try
