@@ -145,6 +145,7 @@ L0:
 
         scriptAvs = ""
         srtFile = GetDosPath(WorkingPath & "legendas.srt")
+        If srtFile = "" Then srtFile = WorkingPath & "legendas.srt"
 
         ' Non-AVI sources ignore the denoiser options, and Convolution3d always runs here.
         If otherThanAVI Then

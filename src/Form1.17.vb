@@ -164,6 +164,7 @@ Partial Public Class Form1
         ' This short path of the subtitle file is computed before the file's existence is checked.
         ' It is used only after legendas.srt is confirmed to exist.
         Descarga = GetDosPath(WorkingPath & "legendas.srt")
+        If Descarga = "" Then Descarga = WorkingPath & "legendas.srt"
         ResizeMethod = ""
 
         ' This value is used only in the "> 2" letterbox test, so a value of 2.4 takes the

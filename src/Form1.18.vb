@@ -46,6 +46,7 @@ Partial Public Class Form1
         scriptc = ""
 
         legendas = GetDosPath(WorkingPath + "legendas.srt")
+        If legendas = "" Then legendas = WorkingPath + "legendas.srt"
 
         Dim tempRes As String = ""
         Dim NomeSub As Double
