@@ -115,9 +115,8 @@ Partial Public Class Form1
         '--------------------------------------------
         ' setting bitrates
         If jobsList.Items.Count > 0 And (JuntarJobs.Checked = True) And txtBitrateJobs.Text <> "" Then
-            ' In joined-jobs mode the typed value goes in as is. Otherwise the 2.5x scaled bitrate
-            ' is written.
-            ecl_content = Replace(ecl_content, "#BITRATE#", txtBitrateJobs.Text)
+            ' The 2.5x scaled bitrate is written, with or without joined jobs.
+            ecl_content = Replace(ecl_content, "#BITRATE#", bitrate)
         Else
             ecl_content = Replace(ecl_content, "#BITRATE#", bitrate)
         End If
