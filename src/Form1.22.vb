@@ -54,7 +54,7 @@ Partial Class Form1
       MessageBox.Show(excpt.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
     'wavi scripta.avs para o aften, gera audio_map.ac3
-    remov = " " & WorkingPath & "scripta.avs - | """ & startupfolder & "avi2wav\aften.exe"" -acmod 7 -pad 0  -readtoeof 1 -v 0 -b 384 - """ & WorkingPath & "audio_map.ac3"""
+    remov = " """ & WorkingPath & "scripta.avs"" - | """ & startupfolder & "avi2wav\aften.exe"" -acmod 7 -pad 0  -readtoeof 1 -v 0 -b 384 - """ & WorkingPath & "audio_map.ac3"""
     line = """" & startupfolder & "avi2wav\wavi.exe""" & remov
 
     Try

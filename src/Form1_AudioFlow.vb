@@ -58,13 +58,13 @@ Partial Public Class Form1
             ' the first entry is retried, quoted.
             If UserBox.Items.Count > 1 Then 'se existir mérge
                 'pois podiam ter falhado os originais, fazer o audio merged directo o avi merged, pois o AVI_Open foi está a funcionar
-                mergedAviPath = WorkingPath & "avi_muxed.avi"
+                mergedAviPath = """" & WorkingPath & "avi_muxed.avi" & """"
             Else
                 mergedAviPath = """" & UserBox.Items(0) & """"
             End If
             'avi2wav extraction
             processo.programa = """" & startupfolder & "avi2wav\AVI2WAVCMD.exe" & """"
-            processo.args = mergedAviPath & " " & WorkingPath & "audio.wav" 'args
+            processo.args = mergedAviPath & " """ & WorkingPath & "audio.wav""" 'args
             processo.hide = True 'esconder
             AudioProcess(processo) 'executar procedimento AUDIO
         End If
