@@ -428,8 +428,8 @@ Partial Public Class Form1
             Dim sw As New StreamWriter(WorkingPath + "script.avs", False, Encoding.GetEncoding("iso-8859-1"))
             sw.Write(temp)
             sw.Close()
-        Catch eeeeee As System.Exception
-            MessageBox.Show(eeeeee.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As System.Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Dim temp2 As String
@@ -448,8 +448,8 @@ Partial Public Class Form1
             Dim sw2 As New StreamWriter(WorkingPath + "template.ecl", False, Encoding.GetEncoding("iso-8859-1"))
             sw2.Write(Trim(conteudoTemplate))
             sw2.Close()
-        Catch eeeeeee As System.Exception
-            MessageBox.Show(eeeeeee.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As System.Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
