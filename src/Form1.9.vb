@@ -280,7 +280,7 @@ Partial Public Class Form1
 
         Dim delay As Integer
 
-        Dim TEMPP As String
+        Dim comandoCorrigir As String
 
         ' Any language value other than "english" gets Portuguese messages.
         If language = "english" Then
@@ -331,11 +331,11 @@ Partial Public Class Form1
             s = " -core( -input " & GetDosPath(WorkingPath & "audio" & i & ".ac3") & " -output " & a1 & _
                         "  -type ac3 -fix )"
 
-            TEMPP = """" & startupfolder & "Besweet\besplit.exe""" & s
+            comandoCorrigir = """" & startupfolder & "Besweet\besplit.exe""" & s
 
             Try
                 Dim sw As New StreamWriter(WorkingPath & "BES.BAT", False, Encoding.GetEncoding("iso-8859-1"))
-                sw.Write(TEMPP)
+                sw.Write(comandoCorrigir)
                 sw.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -373,14 +373,14 @@ Partial Public Class Form1
 
             End If
 
-            Dim TEMPPP As String
+            Dim comandoDelaycut As String
 
 
-            TEMPPP = """" & startupfolder & "delaycut.exe"" -start " & delay.ToString & " -same " & a1
+            comandoDelaycut = """" & startupfolder & "delaycut.exe"" -start " & delay.ToString & " -same " & a1
 
             Try
                 Dim sw As New StreamWriter(WorkingPath & "ac3delay.BAT", False, Encoding.GetEncoding("iso-8859-1"))
-                sw.Write(TEMPPP)
+                sw.Write(comandoDelaycut)
                 sw.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -417,13 +417,13 @@ Partial Public Class Form1
 
         s = " -core( -input " & GetDosPath(WorkingPath & "segments.lst") & " -prefix " & a & " -type ac3 -join )"
 
-        Dim comandoBesplit As String
+        Dim comandoJuntar As String
 
-        comandoBesplit = """" & startupfolder & "Besweet\besplit.exe""" & s
+        comandoJuntar = """" & startupfolder & "Besweet\besplit.exe""" & s
 
         Try
             Dim sw As New StreamWriter(WorkingPath & "BES.BAT", False, Encoding.GetEncoding("iso-8859-1"))
-            sw.Write(comandoBesplit)
+            sw.Write(comandoJuntar)
             sw.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
