@@ -248,8 +248,8 @@ Partial Public Class Form1
 
                     ' Rates are matched by substring of AviInfo.frameRate.ToString, tested in the
                     ' order 29, 30, 23, 25. So 29.97 takes the first branch and 23.976 the third.
-                    ' A rate that contains none of them, such as 24 or 50, leaves makeBES empty,
-                    ' and besweet then runs with no arguments.
+                    ' A rate that contains none of them, such as 24 or 50, is retimed by its own
+                    ' ratio to 25.
                     If Not InStr(fpsRATEc, "29") = 0 Then
 
                         ' The tempo ratio here is 25000/29970, about 0.834. The 30 fps case uses
@@ -270,6 +270,10 @@ Partial Public Class Form1
                     ElseIf Not InStr(fpsRATEc, "25") = 0 Then
 
                         makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) " & audioBoost & " -azid( -g max ) -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -6ch -b " & audioBitrate & " ) "
+
+                    Else
+
+                        makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) " & audioBoost & " -azid( -g max ) -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -6ch -b " & audioBitrate & " ) "
 
                     End If
 
@@ -312,6 +316,10 @@ Partial Public Class Form1
                     ElseIf Not InStr(fpsRATEc, "25") = 0 Then
 
                         makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) -azid( -L -3db -c normal -s stereo -g max ) -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -b " & audioBitrate & " ) "
+
+                    Else
+
+                        makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) -azid( -L -3db -c normal -s stereo -g max ) -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -b " & audioBitrate & " ) "
 
                     End If
 
@@ -388,6 +396,10 @@ Partial Public Class Form1
 
                             makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) " & audioBoost & " -azid( -g max ) -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -6ch )"
 
+                        Else
+
+                            makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) " & audioBoost & " -azid( -g max ) -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -6ch )"
+
                         End If
 
                     Else
@@ -427,6 +439,10 @@ Partial Public Class Form1
                         ElseIf Not InStr(fpsRATEc, "25") = 0 Then
 
                             makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) -azid( -L -3db -c normal -s surround2 -g max ) -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -b 192 )"
+
+                        Else
+
+                            makeBES = " -core( -input " & Chr(34) & nomeAC3 & Chr(34) & " -output " & besout & " ) -azid( -L -3db -c normal -s surround2 -g max ) -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -b 192 )"
 
                         End If
 

@@ -311,8 +311,8 @@ Partial Public Class Form1
         If regiaoOutput.SelectedIndex = 0 Then
             ' The match is on substrings of the frame rate's text, so it works whatever decimal
             ' separator the culture uses ("29.97" or "29,97" both contain "29"). The order of
-            ' tests decides which branch wins. A rate that contains none of 29, 30, 23 or 25
-            ' leaves fpscmd empty, and an empty BES.BAT is written and run.
+            ' tests decides which branch wins. A rate that contains none of 29, 30, 23 or 25 is
+            ' retimed to 25 fps by its own ratio, as AssumeFPS does to the video.
             If InStr(fps, "29") Then
 
                 ' The -soundtouch ratio 29970:25000 matches the 29.97 to 25 fps change, so a 100 s
@@ -337,6 +337,11 @@ Partial Public Class Form1
             ElseIf InStr(fps, "25") Then
 
                 BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -b " & audioBitrate & " ) "
+                fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
+
+            Else
+
+                BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -b " & audioBitrate & " ) "
                 fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
 
             End If
@@ -364,6 +369,11 @@ Partial Public Class Form1
                 ' The ratio 25000:23976 retimes 25 fps audio to the 23.976 fps NTSC output. It is
                 ' the inverse of the film-to-PAL case above.
                 BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " -r 25000 23976 ) -ac3enc( -b " & audioBitrate & " ) "
+                fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
+
+            Else
+
+                BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & If(AviInfo.frameRate < 29, " -r " & CInt(AviInfo.frameRate * 1000) & " 23976", "") & " ) -ac3enc( -b " & audioBitrate & " ) "
                 fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
 
 
@@ -412,6 +422,11 @@ Partial Public Class Form1
                     BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -2ch ) "
                     fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
 
+                Else
+
+                    BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -2ch ) "
+                    fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
+
                 End If
 
 
@@ -435,6 +450,11 @@ Partial Public Class Form1
                 ElseIf InStr(fps, "25") Then
 
                     BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & " -r 25000 23976 ) -ac3enc( -2ch ) "
+                    fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
+
+                Else
+
+                    BaseCommand = " -core( -input " & ficheiroSourceWAV & " -output " & ficheiroSaidaAC3 & " ) " & uPan & " -ota( -fs " & AudioRat.ToString & If(AviInfo.frameRate < 29, " -r " & CInt(AviInfo.frameRate * 1000) & " 23976", "") & " ) -ac3enc( -2ch ) "
                     fpscmd = """" & startupfolder & "Besweet\besweet.exe""" & BaseCommand
 
 

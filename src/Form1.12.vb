@@ -246,6 +246,13 @@ Partial Public Class Form1
                                       " -ota( -fs " & AudioRat.ToString() & " )" & _
                                       " -ac3enc( -6ch" & _
                                       " -b " & audioBitrate & " ) "
+                    Else
+                        stringao = " -core( -input " & Chr(34) & AUdioPathData & Chr(34) & " -output " & AC3Path & " )" & _
+                                      " " & BoostString & "" & _
+                                      " -ota( -fs " & AudioRat.ToString() & " )" & _
+                                          " -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 )" & _
+                                      " -ac3enc( -6ch" & _
+                                      " -b " & audioBitrate & " ) "
                     End If
                 Else
                     ' Outside region 0, sources at 29, 30 or 23 fps keep their timing. Every other
@@ -297,6 +304,14 @@ Partial Public Class Form1
                                      " " & BoostString & "" & _
                                       " -azid( -g max )" & _
                                       " -ota( -fs " & AudioRat.ToString() & " )" & _
+                                      " -ac3enc( -6ch" & _
+                                      " -b " & audioBitrate & " ) "
+                    Else
+                        stringao = " -core( -input " & Chr(34) & AUdioPathData & Chr(34) & " -output " & AC3Path & " )" & _
+                                      " " & BoostString & "" & _
+                                      " -azid( -g max )" & _
+                                      " -ota( -fs " & AudioRat.ToString() & " )" & _
+                                      " -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 )" & _
                                       " -ac3enc( -6ch" & _
                                       " -b " & audioBitrate & " ) "
                     End If

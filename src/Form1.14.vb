@@ -153,6 +153,9 @@ Partial Public Class Form1
             ElseIf Not (InStr(fps, "25") = 0) Then
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -b ") & audioBitrate) & " ) "
                 comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+            Else
+                str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -b ") & audioBitrate) & " ) "
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             End If
 
         Else
@@ -169,8 +172,12 @@ Partial Public Class Form1
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -b ") & audioBitrate) & " ) "
                 comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             ElseIf Not (InStr(fps, "25") = 0) Then
-                ' In other regions only 25 fps input is retimed, by 25000/23976.
+                ' In other regions 25 fps input is retimed by 25000/23976, and other rates under
+                ' 29 fps by their own ratio to 23.976.
                 str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " -r 25000 23976 ) -ac3enc( -b ") & audioBitrate) & " ) "
+                comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+            Else
+                str5 = (((((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & If(AviInfo.frameRate < 29, " -r " & CInt(AviInfo.frameRate * 1000) & " 23976", "") & " ) -ac3enc( -b ") & audioBitrate) & " ) "
                 comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
             End If
 
@@ -205,11 +212,13 @@ Partial Public Class Form1
                 ElseIf Not (InStr(fps, "25") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
                     comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                Else
+                    str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -2ch ) "
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 End If
             Else
                 If Not (InStr(fps, "29") = 0) Then
-                    ' The retry's retime ratios for this region match the first pass: only 25 fps
-                    ' is converted.
+                    ' The retry's retime ratios for this region match the first pass.
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " ) -ac3enc( -2ch ) "
                     comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "30") = 0) Then
@@ -220,6 +229,9 @@ Partial Public Class Form1
                     comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 ElseIf Not (InStr(fps, "25") = 0) Then
                     str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & " -r 25000 23976 ) -ac3enc( -2ch ) "
+                    comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
+                Else
+                    str5 = (((((((" -core( -input " & audio) & " -output ") & AudioCodeString) & " ) ") & value) & " -ota( -fs ") & AudioRat.ToString) & If(AviInfo.frameRate < 29, " -r " & CInt(AviInfo.frameRate * 1000) & " 23976", "") & " ) -ac3enc( -2ch ) "
                     comandoBesweet = ("""" & startupfolder & "Besweet\besweet.exe""" & str5)
                 End If
             End If

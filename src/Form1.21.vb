@@ -667,7 +667,7 @@ Partial Public Class Form1
 
         ' Source rates are matched by substring on their text, tested in the order 29, 30, 23, 25.
         ' For example, 29.97 hits the first test and gets 29970 to 25000. A PAL rate that matches
-        ' none leaves opcoes empty, so the batch file holds only the BeSweet path.
+        ' none, such as 24 or 50, is retimed by its own ratio to 25.
         If (regiaoOutput.SelectedIndex = 0) Then
 
             'PAL/SECAM
@@ -696,6 +696,10 @@ Partial Public Class Form1
                 ' de 25 p/s
 
                 opcoes = " -core( -input """ & audioAC3 & """ -output " & bestAUDIOpath & " ) -azid( -g max ) -ota( -fs " & AudioRat.ToString & " ) -ac3enc( ) "
+
+            Else
+
+                opcoes = " -core( -input """ & audioAC3 & """ -output " & bestAUDIOpath & " ) -azid( -g max ) -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( ) "
 
             End If
 

@@ -134,13 +134,12 @@ Partial Public Class Form1
         ' example, "32000" or "abc" both end up as 44100, and "48000" stays.
         If Val(AudioRat) <= 44100 Then AudioRat = "44100"
 
-        ' Index 0 retimes 29/30 fps sources to 25 fps with soundtouch (29970/25000 = 1.1988) and
-        ' 23 fps sources with -r 960 1001 (about 0.959). Any other index retimes 25 fps sources by
-        ' 25000/23976 and leaves the rest at their speed.
+        ' Index 0 retimes 29/30 fps sources to 25 fps with soundtouch (29970/25000 = 1.1988),
+        ' 23 fps sources with -r 960 1001 (about 0.959) and any other rate but 25 by its own ratio.
+        ' Any other index retimes 25 fps and other sources under 29 fps to 23.976 and leaves the
+        ' rest at their speed, as the video script does.
         If regiaoOutput.SelectedIndex = 0 Then 'NTSC 29fps
-            ' InStr matches the text anywhere in the frame rate, so "29.97" takes this branch. If
-            ' none of 29, 30, 23 or 25 appear, cmdAbesin stays "" and an empty BES.BAT is written
-            ' and run.
+            ' InStr matches the text anywhere in the frame rate, so "29.97" takes this branch.
             If InStr(Fps, "29") Then 'NTSC 29fps
                 cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r 29970 25000 ) -ac3enc( -b " & audioBitrate & " ) "
                 cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
@@ -152,6 +151,9 @@ Partial Public Class Form1
                 cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
             ElseIf InStr(Fps, "25") Then 'PAL
                 cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -b " & audioBitrate & " ) "
+                cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
+            Else
+                cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -b " & audioBitrate & " ) "
                 cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
             End If
         Else
@@ -166,6 +168,9 @@ Partial Public Class Form1
                 cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
             ElseIf InStr(Fps, "25") Then 'PAL
                 cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & " -r 25000 23976 ) -ac3enc( -b " & audioBitrate & " ) "
+                cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
+            Else
+                cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & If(AviInfo.frameRate < 29, " -r " & CInt(AviInfo.frameRate * 1000) & " 23976", "") & " ) -ac3enc( -b " & audioBitrate & " ) "
                 cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
             End If
         End If
@@ -206,6 +211,9 @@ Partial Public Class Form1
                 ElseIf InStr(Fps, "25") Then 'PAL
                     cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & " ) -ac3enc( -2ch ) "
                     cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
+                Else
+                    cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & " ) -soundtouch( -r " & CInt(AviInfo.frameRate * 1000) & " 25000 ) -ac3enc( -2ch ) "
+                    cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
                 End If
             Else
                 If InStr(Fps, "29") Then 'NTSC 29fps
@@ -219,6 +227,9 @@ Partial Public Class Form1
                     cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
                 ElseIf InStr(Fps, "25") Then 'PAL
                     cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & " -r 25000 23976 ) -ac3enc( -2ch ) "
+                    cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
+                Else
+                    cmdAudio = " -core( -input " & dosWavPath & " -output " & dosAC3Path & " ) " & boostCMD & " -ota( -fs " & AudioRat.ToString & If(AviInfo.frameRate < 29, " -r " & CInt(AviInfo.frameRate * 1000) & " 23976", "") & " ) -ac3enc( -2ch ) "
                     cmdAbesin = """" & startupfolder & "Besweet\besweet.exe" & """" & cmdAudio
                 End If
             End If
