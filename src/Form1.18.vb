@@ -65,11 +65,10 @@ Partial Public Class Form1
         End If
 
         If otherThanAVI Then
-            If Not sourceAAC Then
-                ' The Matroska audio is demuxed only when keepMatroska is checked and exactly one
-                ' file is listed in ListBox1. In every other case, tmpAudio stays empty unless the
-                ' source is RMVB.
-                If VideoGen.tipo = "MKV" And keepMatroska.Checked And ListBox1.Items.Count = 1 Then
+            If Not sourceAAC Or VideoGen.tipo = "RMVB" Then
+                ' A Matroska AC3 or DTS track is demuxed for NicAC3Source or NicDTSSource, and
+                ' RMVB audio, AAC included, is saved as the WAV that WAVSource reads.
+                If VideoGen.tipo = "MKV" And (sourceAC3 Or sourceDTS) Then
                     DemuxMKVMute()
                     If sourceAC3 Or sourceDTS Then
                         ' When no separate AC3 name was recorded, the demuxed AudioFile is used
@@ -80,7 +79,7 @@ Partial Public Class Form1
                         ' the long name is used instead.
                         If tmpAudio = "" Then tmpAudio = nomeAC3
                     End If
-                ElseIf VideoGen.tipo = "RMVB" And Not sourceAAC Then
+                ElseIf VideoGen.tipo = "RMVB" Then
                     demuxOtherMute()
                     tmpAudio = GetDosPath(AudioFile)
                     If tmpAudio = "" Then tmpAudio = AudioFile

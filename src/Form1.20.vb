@@ -92,10 +92,10 @@ Partial Public Class Form1
 
             ' aux receives the demuxed audio path that NicAC3Source, NicDTSSource and WAVSource
             ' use in the script. It is set only here, so this step must run before any template is
-            ' built.
-            If Not sourceAAC Then
+            ' built. A Matroska AC3 or DTS track and RMVB audio, AAC included, are demuxed.
+            If Not sourceAAC Or VideoGen.tipo = "RMVB" Then
 
-                If VideoGen.tipo = "MKV" And keepMatroska.Checked And ListBox1.Items.Count = 1 Then
+                If VideoGen.tipo = "MKV" And (sourceAC3 Or sourceDTS) Then
 
                     DemuxMKVMute()
 
@@ -108,7 +108,7 @@ Partial Public Class Form1
                         If aux = "" Then aux = """" + nomeAC3 & """"
                     End If
 
-                ElseIf VideoGen.tipo = "RMVB" And Not sourceAAC Then
+                ElseIf VideoGen.tipo = "RMVB" Then
 
                     demuxOtherMute()
                     aux = GetDosPath(AudioFile)
