@@ -14,8 +14,8 @@ Partial Public Class Form1
 
     Private Function tudoINIOK(Optional ByVal novoJob As Boolean = False) As Boolean
 
-        ' Any runtime error jumps to the label at the end, which has no Return, so the function
-        ' then returns False and the job does not start, with no message.
+        ' Any runtime error jumps to the label at the end, which shows it and has no Return, so
+        ' the function then returns False and the job does not start.
         On Error GoTo er
 
         Dim liv0, contador8_1, contador8_2 As Long
@@ -215,6 +215,7 @@ Partial Public Class Form1
         Return True
 
 er:
+        MessageBox.Show(Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
 
     End Function
 
