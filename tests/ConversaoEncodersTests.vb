@@ -80,18 +80,39 @@ Public Class ConversaoEncodersTests
         End If
     End Sub
 
-    ' A source not at 25 fps is shown at 25 on a PAL DVD: each audio branch speeds its track up
-    ' by the same ratio, so the sound lasts as long as the pictures.
+    ' A source not at 25 fps is shown at 25 on a PAL DVD: each audio branch retimes its track by
+    ' the same ratio, so the sound lasts as long as the pictures; 24 and 50 fps too (BeSweet in
+    ' demuxAudio and demuxAudio_Direct).
     <Theory>
-    <InlineData("-c:a libmp3lame")>
-    <InlineData("-c:a ac3 -b:a 192k")>
-    <InlineData("-c:a dca -strict -2")>
-    Public Sub Fonte23976ParaPalTemOAudioComADuracaoPal(ByVal audio As String)
-        Dim trabalho As String = Converter(Video("filme.avi", "-c:v mpeg4 -ar 48000 -ac 2 " & audio, 3, "24000/1001"))
+    <InlineData("-c:a libmp3lame", "24000/1001")>
+    <InlineData("-c:a ac3 -b:a 192k", "24000/1001")>
+    <InlineData("-c:a dca -strict -2", "24000/1001")>
+    <InlineData("-c:a libmp3lame", "24")>
+    <InlineData("-c:a ac3 -b:a 192k", "50")>
+    Public Sub FonteNaoPalParaPalTemOAudioComADuracaoPal(ByVal audio As String, ByVal fps As String)
+        Dim trabalho As String = Converter(Video("filme.avi", "-c:v mpeg4 -ar 48000 -ac 2 " & audio, 3, fps))
         Dim mpeg As String = IO.Path.Combine(trabalho, "multiplex.mpg")
         Dim pal As Double = CInt(Sonda(IO.Path.Combine(trabalho, "video.mpv"), "v", "nb_read_frames")) / 25
         Assert.Equal("ac3", Sonda(mpeg, "a", "codec_name"))
         Assert.InRange(Duracao(mpeg), pal - 0.07, pal + 0.07)
+    End Sub
+
+    ' ConvertXtoDVD and FFMPEG take the sound from their script: an MKV's AC3 track that is not
+    ' kept as it is, and an RM's AAC track, are demuxed for it first.
+    <Theory>
+    <InlineData("filme.mkv", "-c:v libx264 -c:a ac3 -ar 48000", 5)>
+    <InlineData("filme.mkv", "-c:v libx264 -c:a ac3 -ar 48000", 6)>
+    <InlineData("filme.rm", "-c:v rv20 -c:a aac -ar 44100", 5)>
+    <InlineData("filme.rm", "-c:v rv20 -c:a aac -ar 44100", 6)>
+    Public Sub AudioDoScriptDeMkvAc3EDeRmAac(ByVal nome As String, ByVal opcoes As String, ByVal encoder As Integer)
+        Dim trabalho As String = Converter(Video(nome, opcoes),
+            Sub(f)
+                f.Encoder.SelectedIndex = encoder
+                f.keepMatroska.Checked = False
+            End Sub)
+        Dim script As String = IO.File.ReadAllText(IO.Path.Combine(trabalho, If(encoder = 5, "dvd.avs", "script.avs")))
+        Dim audio As String = Text.RegularExpressions.Regex.Match(script, "a=\w+Source\(""(.+)""\)").Groups(1).Value
+        Assert.True(IO.File.Exists(audio), script)
     End Sub
 
     <Fact>
